@@ -1,0 +1,2 @@
+' WinForms tests share one thread: parallel runs crash Mono's libgdiplus.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
