@@ -12,8 +12,8 @@ Imports System.Windows.Forms
 Public Class S05F_BK_PhieuThuTien
     Inherits Template_4
     Dim WithEvents aaEventFinding As S05F_DKL_PhieuThuTien
-    Dim sec As sg_Sercurity
-    Dim o As sys_ConData
+    Dim sec As sg_Sercurity.sg_Sercurity
+    Dim o As sys_ConData.sys_ConData
     Public lg As String = "v"
     Dim strUser As String = ""
     Dim strHT As String
@@ -39,7 +39,7 @@ Public Class S05F_BK_PhieuThuTien
 
     Private Sub S05F_BK_PhieuThuTien_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            sec = New sg_Sercurity(strUser, "v")
+            sec = New sg_Sercurity.sg_Sercurity(strUser, "v")
             sec.aaSet_Control(Me, lg)
             sec.aaSetPermission(Me)
             ' fClose is read only here, so only the dialog opened by a constructor can close this
@@ -60,16 +60,16 @@ Public Class S05F_BK_PhieuThuTien
         InitializeComponent()
         ' The parameterless constructor defaults to "TM" and a new sys_ConData, and leaves strUser
         ' empty.
-        sec = New sg_Sercurity
+        sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
-        o = New sys_ConData
+        o = New sys_ConData.sys_ConData
         strHT = "TM"
         ' The search dialog runs modally inside the constructor, before Load. Its aaEventFinding
         ' handler either fills the grid or sets fClose, which Load then checks.
         aaEventFinding = New S05F_DKL_PhieuThuTien(strHT, o, sec, lg)
         aaEventFinding.ShowDialog()
     End Sub
-    Public Sub New(ByVal HinhThuc As String, ByVal objData As sys_ConData, ByVal objSec As sg_Sercurity, ByVal strLang As String, ByVal User As String)
+    Public Sub New(ByVal HinhThuc As String, ByVal objData As sys_ConData.sys_ConData, ByVal objSec As sg_Sercurity.sg_Sercurity, ByVal strLang As String, ByVal User As String)
         InitializeComponent()
         sec = objSec
         lg = strLang
@@ -112,7 +112,7 @@ Public Class S05F_BK_PhieuThuTien
             strTemplate = Application.StartupPath & "\BaoCao\Excels\S05F_BK_PhieuThuTien.xls"
 
             Dim count As Integer = 0
-            tmp = New sys_ExportExcel(FormatNumExcel, FormatDate, True)
+            tmp = New sys_ExportExcel.sys_ExportExcel(FormatNumExcel, FormatDate, True)
             oExcel = New Excel.ApplicationClass
             tmp.CreateTemplate(strFile, strTemplate, oExcel, wBook, wSheets, 1)
             ' Data rows start at sheet row 7.
@@ -131,9 +131,9 @@ Public Class S05F_BK_PhieuThuTien
             Next
             tmp.XuatDuLieu(oExcel, wBook, wSheets, "Từ ngày: " & Format(dTuNgay, "dd/MM/yyyy") & " đến ngày: " & Format(dDenNgay, "dd/MM/yyyy"), 4, 0, , , , , , Excel.XlHAlign.xlHAlignCenter, , , 1)
             If dtCompany.Rows.Count > 0 Then
-                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("CompanyName"), 3, 0, , 1, , , , Excel.XlHAlign.xlHAlignCenter, , , 1)
-                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("CompanyAddress"), 4, 0, , 1, , , , Excel.XlHAlign.xlHAlignLeft, , , 1)
-                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("Tel"), 5, 0, , 1, , , , Excel.XlHAlign.xlHAlignLeft, , , 1)
+                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("CompanyName"), 0, 0, , 1, , , , Excel.XlHAlign.xlHAlignCenter, , , 1)
+                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("CompanyAddress"), 1, 0, , 1, , , , Excel.XlHAlign.xlHAlignLeft, , , 1)
+                tmp.XuatDuLieu(oExcel, wBook, wSheets, dtCompany.Rows(0).Item("Tel"), 2, 0, , 1, , , , Excel.XlHAlign.xlHAlignLeft, , , 1)
             End If
 
             tmp.CreateTemplate_Destroy(oExcel, wBook, wSheets)

@@ -38,7 +38,7 @@ Partial Public Class S05F_PhieuChiTien
         o = New sys_ConData.sys_ConData
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
-        Mode = sys_InheritsForm.CStatus_Form.Status_Form.Status_New
+        Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         ' The search dialogs are WithEvents fields, so assigning them after InitializeComponent is
@@ -61,7 +61,7 @@ Partial Public Class S05F_PhieuChiTien
         o = objData
         lg = strLang
         strUser = User
-        Mode = sys_InheritsForm.CStatus_Form.Status_Form.Status_New
+        Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add
         strMaPhieu = ""
         strHinhThuc = HinhThuc
         fCT = New sys_COUNTER.sys_cCounter
@@ -82,7 +82,7 @@ Partial Public Class S05F_PhieuChiTien
         lg = strLang
         strUser = User
         strHinhThuc = HinhThuc
-        Mode = sys_InheritsForm.CStatus_Form.Status_Form.Status_View
+        Mode = sys_InheritsForm.CStatus_Form.Status_Form.View
         fCT = New sys_COUNTER.sys_cCounter
         sfPhi = New sys_Utility.FormSearch
         sfBoPhan = New sys_Utility.FormSearch

@@ -18,7 +18,7 @@ Partial Public Class S05F_PhieuChiTien
         Try
             LoadData()
 
-            If Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi Then
+            If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add Then
                 'New Mode
                 NewMode()
                 ' In new mode every grid and the tax panel start hidden; Changed_LoaiPhieu then
@@ -29,7 +29,7 @@ Partial Public Class S05F_PhieuChiTien
                 panThue.Visible = False
 
                 Changed_LoaiPhieu()
-            ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.XemChiTiet Then
+            ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.View Then
                 ReadOnlyMode()
             End If
 
@@ -414,12 +414,12 @@ Partial Public Class S05F_PhieuChiTien
 
                     ' When sdCT is set, both ID1 and the voucher number ID2 are generated.
                     ' Otherwise only ID1 is generated and ID2 keeps what the user typed.
-                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi And sdCT Then
+                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add And sdCT Then
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS()
                         dtInfo.Rows(0).Item("ID2") = GetCongTo()
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                         txtID2.aaText = dtInfo.Rows(0).Item("ID2")
-                    ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi And Not sdCT Then
+                    ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add And Not sdCT Then
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS()
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                     End If
@@ -444,12 +444,12 @@ Partial Public Class S05F_PhieuChiTien
 
                     ' Counters are advanced only after all four tables are written, so a failed
                     ' write in this attempt never reaches them.
-                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi And sdCT Then
+                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add And sdCT Then
                         'Tang Ma Dvcs
                         TangMaDVCS()
                         'Tang Cong To
                         TangCongTo()
-                    ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi And Not sdCT Then
+                    ElseIf Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add And Not sdCT Then
                         'Tang Ma Dvcs
                         TangMaDVCS()
                     End If
@@ -463,7 +463,7 @@ Partial Public Class S05F_PhieuChiTien
                     ' SetAdded turns each remaining row back into an insert. Only new vouchers are
                     ' reset; in other modes the tables keep their current states.
                     S05M_ThuChiTien.o.RollBackTransaction()
-                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.ThemMoi Then
+                    If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add Then
                         dtInfo.AcceptChanges()
                         dtInfo.Rows(0).SetAdded()
                         dtTM.AcceptChanges()

@@ -56,7 +56,7 @@ Partial Public Class S05F_PhieuChiTien
         Try
             ' If the editor text matches no invoice in the last loaded list, the row is reset to
             ' blanks and zero amounts. Editing then returns to the invoice column.
-            If dtHoaDon.Select("MaPhieu = '" + gCN.Editor.Text + "'").Length = 0 Then
+            If dtHoaDon.Select("MaPhieu2 = '" + gCN.Editor.Text + "'").Length = 0 Then
                 gCN(gCN.Row, "LoaiCT") = ""
                 gCN.Editor.Text = ""
                 gCN(gCN.Row, "ID1") = txtID1.aaText
@@ -221,7 +221,7 @@ Partial Public Class S05F_PhieuChiTien
 
     Private Sub S05F_PhieuChiTien_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Confirmation is asked only while adding or editing. Answering No cancels the close.
-        If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add_Form Or Mode = sys_InheritsForm.CStatus_Form.Status_Form.Edit_Form Then
+        If Mode = sys_InheritsForm.CStatus_Form.Status_Form.Add Or Mode = sys_InheritsForm.CStatus_Form.Status_Form.Edit Then
             ' The message and its title use the Vietnamese text when lg is "v" and the other text
             ' otherwise.
             If MessageBox.Show(IIf(S05M_ThuChiTien.lg.ToLower = "v", S05M_ThuChiTien.MsgCloseV, S05M_ThuChiTien.MsgCloseE), IIf(S05M_ThuChiTien.lg.ToLower = "v", S05M_ThuChiTien.MsgTitleV, S05M_ThuChiTien.MsgTitleE), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then

@@ -34,7 +34,7 @@ Partial Public Class S05F_PhieuThuTien
         ' With no arguments the form opens as a "TM" voucher in language "v", and
         ' S05M_ThuChiTien.strUser keeps whatever value it already held.
         strHinhThuc = "TM"
-        Mode = CStatus_Form.Status_Form.Add_New
+        Mode = CStatus_Form.Status_Form.Add
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         ' These fields are WithEvents, so any Handles clauses on them attach only when they are
@@ -46,7 +46,7 @@ Partial Public Class S05F_PhieuThuTien
     End Sub
 
     ''' <summary>
-    ''' Starts a blank voucher in Add_New mode, with HinhThuc taking the place of the default "TM".
+    ''' Starts a blank voucher in Add mode, with HinhThuc taking the place of the default "TM".
     ''' </summary>
     Public Sub New(ByVal HinhThuc As String, ByVal objData As sys_ConData.sys_ConData, ByVal objSec As sg_Sercurity.sg_Sercurity, ByVal strLang As String, ByVal User As String)
         InitializeComponent()
@@ -57,7 +57,7 @@ Partial Public Class S05F_PhieuThuTien
         S05M_ThuChiTien.lg = strLang
         S05M_ThuChiTien.strUser = User
         strHinhThuc = HinhThuc
-        Mode = CStatus_Form.Status_Form.Add_New
+        Mode = CStatus_Form.Status_Form.Add
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         sfPhi = New sys_Utility.FormSearch
@@ -67,8 +67,8 @@ Partial Public Class S05F_PhieuThuTien
     End Sub
 
     ''' <summary>
-    ''' The only constructor that sets strMaPhieu to a voucher code and starts in View_List mode.
-    ''' The other two leave strMaPhieu empty and start in Add_New.
+    ''' The only constructor that sets strMaPhieu to a voucher code and starts in View mode.
+    ''' The other two leave strMaPhieu empty and start in Add.
     ''' </summary>
     Public Sub New(ByVal MaPhieu As String, ByVal HinhThuc As String, ByVal objData As sys_ConData.sys_ConData, ByVal objSec As sg_Sercurity.sg_Sercurity, ByVal strLang As String, ByVal User As String)
         InitializeComponent()
@@ -78,7 +78,7 @@ Partial Public Class S05F_PhieuThuTien
         S05M_ThuChiTien.lg = strLang
         S05M_ThuChiTien.strUser = User
         strHinhThuc = HinhThuc
-        Mode = CStatus_Form.Status_Form.View_List
+        Mode = CStatus_Form.Status_Form.View
         fCT = New sys_COUNTER.sys_cCounter
         sfPhi = New sys_Utility.FormSearch
         sfHoaDon = New sys_Utility.FormSearch

@@ -24,7 +24,7 @@ Partial Public Class S05F_PhieuThuTien
         ' Any failure while loading closes the form instead of leaving it half filled.
         Try
             LoadData(0)
-            If Mode = Status_Form.Insert_Mode Then
+            If Mode = Status_Form.Add Then
                 NewMode()
                 ' In insert mode the detail grids and the tax panel start hidden.
                 gTM.Visible = False
@@ -32,7 +32,7 @@ Partial Public Class S05F_PhieuThuTien
                 gKH.Visible = False
                 panThue.Visible = False
                 Changed_LoaiPhieu()
-            ElseIf Mode = Status_Form.Read_Only Then
+            ElseIf Mode = Status_Form.View Then
                 ReadOnlyMode()
             End If
             sec.aaSet_Control(Me, S05M_ThuChiTien.lg)
@@ -210,22 +210,22 @@ Partial Public Class S05F_PhieuThuTien
     Private Sub GetData()
         Try
             ' All four queries are keyed by strMaPhieu and the current language.
-            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetDataInfo_ThuTien", cmdType.StoreProcedure)
+            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetDataInfo_ThuTien", cmdType.StoredProcedure)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, S05M_ThuChiTien.lg)
             dtInfo = S05M_ThuChiTien.o.ExecCommand_ReturnTable(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_TM", cmdType.StoreProcedure)
+            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_TM", cmdType.StoredProcedure)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, S05M_ThuChiTien.lg)
             dtTM = S05M_ThuChiTien.o.ExecCommand_ReturnTable(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_CN", cmdType.StoreProcedure)
+            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_CN", cmdType.StoredProcedure)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, S05M_ThuChiTien.lg)
             dtCN = S05M_ThuChiTien.o.ExecCommand_ReturnTable(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_KH", cmdType.StoreProcedure)
+            S05M_ThuChiTien.o.Add_NewCommand("S05S_GetData_ThuTien_KH", cmdType.StoredProcedure)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, S05M_ThuChiTien.lg)
             dtKH = S05M_ThuChiTien.o.ExecCommand_ReturnTable(S05M_ThuChiTien.o.Get_NewCommand)
@@ -382,14 +382,14 @@ Partial Public Class S05F_PhieuThuTien
                     S05M_ThuChiTien.o.BeginTransaction()
 
                     'Set Value for Primary key: Increase Counter
-                    If Mode = Status_Form.Insert_Mode And sdCT Then
+                    If Mode = Status_Form.Add And sdCT Then
                         ' The header has exactly one row, and it carries the keys used by the
                         ' detail rows.
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS() 'update lai MaDVCS vao dong dau tien
                         dtInfo.Rows(0).Item("ID2") = GetCongTo()  'update lai MaCT vao dong dau tien
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                         txtID2.aaText = dtInfo.Rows(0).Item("ID2")
-                    ElseIf Mode = Status_Form.Insert_Mode And Not sdCT Then
+                    ElseIf Mode = Status_Form.Add And Not sdCT Then
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS() 'update lai MaDVCS vao dong dau tien 
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                     End If
@@ -397,32 +397,32 @@ Partial Public Class S05F_PhieuThuTien
                     'GetValue for Save
                     GetDataForSave()
                     ' The header is written before the detail tables.
-                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien", cmdType.TextCommand)
+                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien", cmdType.Text)
                     S05M_ThuChiTien.o.UpdateTable(S05M_ThuChiTien.o.Get_NewCommand, dtInfo)
 
-                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_CN", cmdType.TextCommand)
+                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_CN", cmdType.Text)
                     S05M_ThuChiTien.o.UpdateTable(S05M_ThuChiTien.o.Get_NewCommand, dtCN)
 
-                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_TM", cmdType.TextCommand)
+                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_TM", cmdType.Text)
                     S05M_ThuChiTien.o.UpdateTable(S05M_ThuChiTien.o.Get_NewCommand, dtTM)
 
-                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_KH", cmdType.TextCommand)
+                    S05M_ThuChiTien.o.Add_NewCommand("select * from S05T_ThuChiTien_KH", cmdType.Text)
                     S05M_ThuChiTien.o.UpdateTable(S05M_ThuChiTien.o.Get_NewCommand, dtKH)
 
                     ' The counters are increased only after all four tables have been written and
                     ' before the commit. If any earlier step fails, the increase is skipped and
                     ' the next attempt reads the same counter values.
-                    If Mode = Status_Form.Insert_Mode And sdCT Then
+                    If Mode = Status_Form.Add And sdCT Then
                         TangMaDVCS()
                         TangCongTo()
-                    ElseIf Mode = Status_Form.Insert_Mode And Not sdCT Then
+                    ElseIf Mode = Status_Form.Add And Not sdCT Then
                         TangMaDVCS()
                     End If
                     S05M_ThuChiTien.o.CommitTransaction()
                     Exit For
                 Catch ex As Exception
                     S05M_ThuChiTien.o.RollBackTransaction()
-                    If Mode = Status_Form.Insert_Mode Then
+                    If Mode = Status_Form.Add Then
                         ' AcceptChanges comes before SetAdded because SetAdded only works on
                         ' Unchanged rows. AcceptChanges also drops rows marked Deleted. Every
                         ' remaining row is then Added again, so the next attempt inserts the whole
@@ -467,19 +467,19 @@ Partial Public Class S05F_PhieuThuTien
             S05M_ThuChiTien.o.BeginTransaction()
             ' Cancelling only sets Huy=1 on the header and the three detail tables. The rows are
             ' not removed, and all four updates succeed or roll back together.
-            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.TextCommand)
+            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.Text)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S05M_ThuChiTien.o.ExecCommand_NoReturn(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_CN set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.TextCommand)
+            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_CN set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.Text)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S05M_ThuChiTien.o.ExecCommand_NoReturn(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_KH set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.TextCommand)
+            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_KH set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.Text)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S05M_ThuChiTien.o.ExecCommand_NoReturn(S05M_ThuChiTien.o.Get_NewCommand)
 
-            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_TM set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.TextCommand)
+            S05M_ThuChiTien.o.Add_NewCommand("Update S05T_ThuChiTien_TM set Huy=1 where ID1=@ID1 and ThuChi='Thu'", cmdType.Text)
             S05M_ThuChiTien.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S05M_ThuChiTien.o.ExecCommand_NoReturn(S05M_ThuChiTien.o.Get_NewCommand)
             S05M_ThuChiTien.o.CommitTransaction()

@@ -291,7 +291,7 @@ Partial Public Class S05F_PhieuThuTien
             GetData()
             If dtInfo.Rows.Count > 0 Then
                 drInfo = dtInfo.Rows(0)
-                Mode = Status_Form.ReadOnly
+                Mode = Status_Form.View
                 SetDataControl()
                 SetEnableControl(False)
                 EnableButton(True, True, False, True, True)

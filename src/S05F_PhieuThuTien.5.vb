@@ -170,7 +170,7 @@ Partial Public Class S05F_PhieuThuTien
 
     Private Sub cboMaKH_aaItemChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMaKH.aaItemSelected
         Try
-            Dim objCustomer As New S00_DanhMuc.S00C_DanhMuc(SysConn, lg)
+            Dim objCustomer As New S00_DanhMuc.S00C_DanhMuc(o, lg)
             Dim dt As DataTable
             dt = objCustomer.GetDataInfo_KhachHang(cboMaKH.aaValueCode)
             ' With no customer record, address and phone are cleared rather than left from the
@@ -286,6 +286,7 @@ Partial Public Class S05F_PhieuThuTien
             TienPhanBo = txtTienPhanBo.aaText
 
             For Each dr In dtCN.Rows
+                If dr.RowState = DataRowState.Deleted Then Continue For
                 If TienPhanBo >= dr("TienCL") And TienPhanBo > 0 Then
                     dr("TienTT") = dr("TienCL")
                     TienPhanBo = TienPhanBo - dr("TienCL")
