@@ -1,24 +1,27 @@
 Namespace sys_InheritsForm
-    ''' <summary>Base form of the ERP's screens: help, keep-grid-layout (F11) and exit (Esc) buttons at the bottom left.</summary>
+    ''' <summary>
+    ''' Base form of the ERP's screens (784 x 562): small help (F1) and keep-grid-layout (F11) buttons at
+    ''' the top right and the exit (Esc) button at the bottom right; the filter dialogs move or hide them.
+    ''' </summary>
     Public Class Template_4
         Inherits Form
 
-        Protected WithEvents btnF1 As Button = NewButton("Trợ giúp (F1)", 5, 90)
-        Protected WithEvents btnF11 As Button = NewButton("Lưu lưới (F11)", 100, 100)
-        Protected WithEvents btnESC As Button = NewButton("Thoát (Esc)", 205, 85)
+        Protected WithEvents btnF1 As Button = NewButton("?", New Rectangle(759, -1, 22, 22))
+        Protected WithEvents btnF11 As Button = NewButton("F11", New Rectangle(737, -1, 22, 22))
+        Protected WithEvents btnESC As Button = NewButton("Thoát", New Rectangle(715, 532, 65, 25))
 
         ''' <summary>The user asks to keep the grid layout (F11 or btnF11).</summary>
         Public Event aaSaveFormatGrids(sender As Object, e As EventArgs)
 
         Public Sub New()
+            ClientSize = New Size(784, 562)
             KeyPreview = True
             Controls.AddRange({btnF1, btnF11, btnESC})
         End Sub
 
-        Private Function NewButton(text As String, left As Integer, width As Integer) As Button
-            Return New Button With {.Text = text, .Bounds = New Rectangle(left, ClientSize.Height - 30, width, 25),
-                .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left, .UseVisualStyleBackColor = True,
-                .Font = New Font("Microsoft Sans Serif", 8.25F)}
+        Private Shared Function NewButton(text As String, bounds As Rectangle) As Button
+            Return New Button With {.Text = text, .Bounds = bounds, .UseVisualStyleBackColor = True,
+                .Font = New Font("Microsoft Sans Serif", If(bounds.Width < 30, 6.75F, 8.25F))}
         End Function
 
         ' Runs after the derived forms' KeyDown handlers; a key they handled is left alone.
