@@ -49,16 +49,14 @@ Namespace C1.Win.C1FlexGrid
     End Class
 
     Public Class KeyEditEventArgs
-        Inherits KeyEventArgs
+        Inherits RowColEventArgs
 
-        Public Sub New(row As Integer, col As Integer, key As Keys)
-            MyBase.New(key)
-            Me.Row = row
-            Me.Col = col
+        Public Sub New(row As Integer, col As Integer, keyCode As Keys)
+            MyBase.New(row, col)
+            Me.KeyCode = keyCode
         End Sub
 
-        Public ReadOnly Property Row As Integer
-        Public ReadOnly Property Col As Integer
+        Public ReadOnly Property KeyCode As Keys
     End Class
 
     ''' <summary>The grid: shows the DefaultView of a bound DataTable and edits its rows in a text box.</summary>
