@@ -10,10 +10,17 @@ Namespace sys_ConData
     ''' transaction is open runs in that transaction.
     ''' </summary>
     Public Class sys_ConData
-        Public Enum cmdType
-            StoredProcedure
-            Text
-        End Enum
+        ''' <summary>
+        ''' The kind of a command. A class rather than an Enum: the forms import it as a type, and an Enum
+        ''' would bring System.Enum.Format in over Visual Basic's Format.
+        ''' </summary>
+        Public NotInheritable Class cmdType
+            Public Shared ReadOnly StoredProcedure As New cmdType
+            Public Shared ReadOnly Text As New cmdType
+
+            Private Sub New()
+            End Sub
+        End Class
 
         Private ReadOnly cn As MySqlConnection
         Private tran As MySqlTransaction
@@ -26,7 +33,7 @@ Namespace sys_ConData
 
         Public Sub Add_NewCommand(ByVal text As String, ByVal type As cmdType)
             cmd = New MySqlCommand(text)
-            If type = cmdType.StoredProcedure Then cmd.CommandType = CommandType.StoredProcedure
+            If type Is cmdType.StoredProcedure Then cmd.CommandType = CommandType.StoredProcedure
         End Sub
 
         ''' <summary>Parameters keep the caller's names; the provider matches "@TuNgay" to the procedure's TuNgay.</summary>

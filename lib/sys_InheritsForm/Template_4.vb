@@ -14,6 +14,7 @@ Namespace sys_InheritsForm
         Public Event aaSaveFormatGrids(sender As Object, e As EventArgs)
 
         Public Sub New()
+            Font = New Font("Microsoft Sans Serif", 9.75F)
             ClientSize = New Size(784, 562)
             KeyPreview = True
             Controls.AddRange({btnF1, btnF11, btnESC})

@@ -147,7 +147,7 @@ Namespace sys_Utility
             For Each c As Control In DataControls(container, dr.Table)
                 Dim v As Object = dr(c.Name.Substring(3))
                 If TypeOf c Is sg_TextBox Then
-                    CType(c, sg_TextBox).aaText = If(IsDBNull(v), "", v)
+                    CType(c, sg_TextBox).aaText = If(IsDBNull(v), "", v.ToString)
                 ElseIf TypeOf c Is sg_ComboTwoCol Then
                     CType(c, sg_ComboTwoCol).aaValueCode = If(IsDBNull(v), "", v.ToString)
                 ElseIf TypeOf c Is sg_DateTimePicker Then

@@ -60,12 +60,12 @@ Public Class UtilityTests
             Dim btnF5 As New Button With {.Name = "btnF5"}, btnF4 As New Button With {.Name = "btnF4", .Enabled = False}
             Dim btnF2 As New Button With {.Name = "btnF2"}
             f.Controls.AddRange({btnF5, btnF4, btnF2})
-            New sg_Sercurity.sg_Sercurity("ketoan", "v").aaSetPermission(f)
+            Call New sg_Sercurity.sg_Sercurity("ketoan", "v").aaSetPermission(f)
             Assert.False(btnF5.Enabled)
             Assert.False(btnF4.Enabled)
             Assert.True(btnF2.Enabled)
             btnF5.Enabled = True
-            New sg_Sercurity.sg_Sercurity("admin", "v").aaSetPermission(f)
+            Call New sg_Sercurity.sg_Sercurity("admin", "v").aaSetPermission(f)
             Assert.True(btnF5.Enabled)
         End Using
     End Sub
