@@ -10,12 +10,22 @@ Namespace sys_InheritsForm
         Protected WithEvents btnF11 As Button = NewButton("F11", New Rectangle(737, -1, 22, 22))
         Protected WithEvents btnESC As Button = NewButton("Thoát", New Rectangle(715, 532, 65, 25))
 
+        ''' <summary>
+        ''' The screens keep the pixel layout they were designed in. Their designers ask for scaling by
+        ''' font, but the design font is substituted here and measures differently, and the scaled
+        ''' dialogs lose their bottom buttons; so the request is kept and not applied.
+        ''' </summary>
+        Public Shadows Property AutoScaleMode As AutoScaleMode
+
         ''' <summary>The user asks to keep the grid layout (F11 or btnF11).</summary>
         Public Event aaSaveFormatGrids(sender As Object, e As EventArgs)
 
         Public Sub New()
-            Font = New Font("Microsoft Sans Serif", 9.75F)
+            Font = New Font("Microsoft Sans Serif", 8.75F)     ' here the nearest in size to the design font at 9.75
             ClientSize = New Size(784, 562)
+            ' A title from the start: the designers set the client size before their title, and Mono sizes a
+            ' dialog without control box and title as captionless, then takes the title bar from its client area.
+            Text = "S05T_ThuChiTien"
             KeyPreview = True
             Controls.AddRange({btnF1, btnF11, btnESC})
         End Sub
