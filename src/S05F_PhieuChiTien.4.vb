@@ -228,6 +228,7 @@ Partial Public Class S05F_PhieuChiTien
         ' Loops backwards so that added rows, which Delete removes at once, do not shift the
         ' indexes still to be visited.
         For i As Integer = dtCN.Rows.Count - 1 To 0 Step -1
+            If dtCN.Rows(i).RowState = DataRowState.Deleted Then Continue For
             ' A line with a null or zero paid amount counts as empty and is dropped.
             If IsDBNull(dtCN.Rows(i).Item("TienTT")) OrElse dtCN.Rows(i).Item("TienTT") = 0 Then
                 dtCN.Rows(i).Delete()

@@ -222,6 +222,7 @@ Partial Public Class S05F_PhieuThuTien
         ' The loop runs backwards because deleting a row added since the last accept removes it at
         ' once and would shift the indexes still ahead.
         For i As Integer = dtCN.Rows.Count - 1 To 0 Step -1
+            If dtCN.Rows(i).RowState = DataRowState.Deleted Then Continue For
             ' Lines with no paid amount, or zero, are dropped.
             If IsDBNull(dtCN.Rows(i).Item("TienTT")) OrElse dtCN.Rows(i).Item("TienTT") = 0 Then
                 dtCN.Rows(i).Delete()

@@ -63,10 +63,10 @@ Public Module Ui
                End Sub
     End Function
 
-    ''' <summary>A key as the user presses it on a form or a grid (dialog keys, then the form's KeyDown).</summary>
+    ''' <summary>A key as the user presses it on a grid, a look-up dialog or a form (the form's KeyDown).</summary>
     Public Sub Press(ByVal c As Control, ByVal key As Keys)
         If TypeOf c Is DataGridView Then
-            GetType(DataGridView).GetMethod("ProcessDialogKey", Hidden).Invoke(c, {key})
+            GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Hidden).Invoke(c, {New KeyEventArgs(key)})
         ElseIf TypeOf c Is sys_Utility.FormSearch Then
             c.GetType().GetMethod("ProcessDialogKey", Hidden).Invoke(c, {key})
         Else

@@ -1,0 +1,171 @@
+Imports sys_ConData.sys_ConData
+
+''' <summary>The voucher jobs, through the forms as the start joins them, answered as a user does.</summary>
+Public Class VoucherTests
+    Implements IDisposable
+
+    Private ReadOnly o As New sys_ConData.sys_ConData
+    Private ReadOnly opened As New List(Of Form)
+
+    Public Sub New()
+        Messages.Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In opened
+            Modal(Sub() f.Close())                               ' a question on closing is let through
+            f.Dispose()
+        Next
+    End Sub
+
+    Private Function Thu(ByVal hinhThuc As String, Optional ByVal user As String = "admin") As S05F_PhieuThuTien
+        Return Show(New S05F_PhieuThuTien(hinhThuc, o, New sg_Sercurity.sg_Sercurity(user, "v"), "v", user))
+    End Function
+
+    Private Function Chi(ByVal hinhThuc As String, Optional ByVal user As String = "admin") As S05F_PhieuChiTien
+        Return Show(New S05F_PhieuChiTien(hinhThuc, o, New sg_Sercurity.sg_Sercurity(user, "v"), "v", user))
+    End Function
+
+    Private Function Show(Of T As Form)(ByVal f As T) As T
+        opened.Add(f)
+        f.Show()
+        Wait()
+        Return f
+    End Function
+
+    ''' <summary>Rows of a saved voucher: its header, or its lines of one kind (TM, CN, KH).</summary>
+    Private Function Saved(ByVal id1 As String, Optional ByVal lines As String = "") As DataTable
+        o.Add_NewCommand("select * from S05T_ThuChiTien" & If(lines = "", "", "_" & lines) & " where ID1 = @ID1", cmdType.Text)
+        o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, id1)
+        Return o.ExecCommand_ReturnTable(o.Get_NewCommand)
+    End Function
+
+    ''' <summary>Picks a code in a grid's code cell through its look-up dialog (Enter on the cell).</summary>
+    Private Sub Lookup(ByVal g As sg_Controls.sg_Grid, ByVal row As Integer, ByVal col As String, ByVal code As String)
+        Type(g, row, col, "")
+        Modal(Sub() Press(g, Keys.Enter), Search(code))
+    End Sub
+
+    <Fact>
+    Public Sub NewReceiptWithTaxedFeeLineIsNumberedAndSaved()
+        Dim f As S05F_PhieuThuTien = Thu("TM")
+        Dim id1 As String = f.txtID1.aaText, id2 As String = f.txtID2.aaText
+        Pick(f.cboLoaiPhieu, "TTK")
+        Pick(f.cboMaKH, "KH02")
+        Lookup(f.gTM, 1, "MaPhi", "CP02")
+        Assert.Equal("BoPhan", f.gTM.Cols(f.gTM.Col).Name)
+        Lookup(f.gTM, 1, "BoPhan", "BP01")
+        Type(f.gTM, 1, "TongTien", "1000000")
+        Press(f.gTM, Keys.Enter)
+        Pick(f.cboThueSuat, "T10")
+        Assert.Equal({"1100000"}, {f.txtTongThanhToan.aaText})
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Equal({"Lưu thành công!"}, Messages)
+        Dim h As DataRow = Saved(id1).Rows(0)
+        Assert.Equal({id2, "TTK", "KH02", "T10", "Thu"}, {h("ID2"), h("LoaiPhieu"), h("MaKH"), h("ThueSuat"), h("ThuChi")})
+        Assert.Equal({1000000D, 100000D, 1100000D}, {h("TongTien"), h("TienThue"), h("TongThanhToan")})
+        Dim line As DataRow = Saved(id1, "TM").Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({"CP02", "Phí dịch vụ", "BP01", "Phòng kế toán"}, {line("MaPhi"), line("TenPhi"), line("BoPhan"), line("TenBoPhan")})
+        Press(f, Keys.F3)
+        Assert.Equal(CInt(id2.Substring(2)) + 1, CInt(f.txtID2.aaText.Substring(2)))
+    End Sub
+
+    <Fact>
+    Public Sub PaymentOnInvoicesAllocatesInOrderAndRefusesAMismatch()
+        Dim f As S05F_PhieuChiTien = Chi("TM")
+        Dim id1 As String = f.txtID1.aaText
+        Pick(f.cboLoaiPhieu, "CCN")
+        Pick(f.cboMaKH, "NCC01")
+        f.btnChonTatCaHoaDon.PerformClick()                     ' MH0001 owes 5.000.000, MH0002 2.000.000
+        f.txtTienPhanBo.aaText = "6000000"
+        f.btnPhanBoTien.PerformClick()
+        Assert.Equal({5000000D, 1000000D}, {f.gCN(1, "TienTT"), f.gCN(2, "TienTT")})
+        f.txtTienPhanBo.aaText = "6500000"
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Contains("Tiền phân bổ và tổng tiền không khớp nhau.", Messages(0))
+        Assert.Equal(0, Saved(id1).Rows.Count)
+        f.txtTienPhanBo.aaText = "6000000"
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Equal("Lưu thành công!", Messages(1))
+        Assert.Equal(2, Saved(id1, "CN").Rows.Count)
+        Dim owed As DataTable = f.LayDSHoaDon("NCC01")
+        Assert.Equal("MH0002|1000000,00", String.Join(";", owed.Rows.Cast(Of DataRow)().Select(Function(r) r("MaPhieu2") & "|" & r("TienCL"))))
+    End Sub
+
+    <Fact>
+    Public Sub EditedReceiptAllocatesOverItsLiveLinesOnly()
+        Dim f As S05F_PhieuThuTien = Show(New S05F_PhieuThuTien("TT000001", "TM", o, New sg_Sercurity.sg_Sercurity("admin", "v"), "v", "admin"))
+        Press(f, Keys.F2)
+        f.gCN.Row = 1
+        Press(f.gCN, Keys.Delete)                                ' the saved HD0001 line
+        f.btnChonTatCaHoaDon.PerformClick()
+        f.txtTienPhanBo.aaText = "1000000"
+        Modal(AddressOf f.btnPhanBoTien.PerformClick)
+        Assert.Empty(Messages)
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Equal({"Lưu thành công!"}, Messages)
+        Dim line As DataRow = Saved("TT000001", "CN").Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({"HD0001", "1000000,00"}, {line("MaHD2"), line("TienTT").ToString})
+    End Sub
+
+    <Fact>
+    Public Sub BankPaymentWithCustomerLinesTakesAHandNumber()
+        Dim f As S05F_PhieuChiTien = Chi("NH")
+        Dim id1 As String = f.txtID1.aaText
+        Assert.True(f.txtID2.Enabled)                            ' the bank payment counter is kept by hand
+        f.txtID2.aaText = "BN-TAY-01"
+        Pick(f.cboLoaiPhieu, "CKH")
+        Pick(f.cboHinhThuc, "CK")
+        Pick(f.cboMaKH, "KH03")
+        Lookup(f.gKH, 1, "MaKH", "KH01")
+        Assert.Equal({"Công ty TNHH Minh Anh", "TongTien"}, {f.gKH(1, "TenKH"), f.gKH.Cols(f.gKH.Col).Name})
+        Type(f.gKH, 1, "TongTien", "750000")
+        Press(f.gKH, Keys.Enter)
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Dim h As DataRow = Saved(id1).Rows(0)
+        Assert.Equal({"BN-TAY-01", "CKH", "CK", "Chi", "750000,00"}, {h("ID2"), h("LoaiPhieu"), h("HinhThuc"), h("ThuChi"), h("TongThanhToan").ToString})
+        Assert.Equal("KH01", Saved(id1, "KH").Rows(0)("MaKH"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveIsRefusedWithItsReasonsAndStoresNothing()
+        Dim f As S05F_PhieuChiTien = Chi("NH")
+        Dim id1 As String = f.txtID1.aaText
+        f.cboLoaiPhieu.aaValueCode = ""
+        f.dtpNgayHT.aaValue = New Date(1900, 1, 1)
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Equal({"Chưa chọn loại phiếu.", "Chưa nhập mã phiếu.", "Chưa chọn hình thức thanh toán.", "Chưa chọn khách hàng.",
+                      "Ngày HT không được để trống.", "Chưa nhập chi tiết thu.", ""}, Messages(0).Split({vbCrLf}, StringSplitOptions.None))
+        Assert.Equal(0, Saved(id1).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PickersClearACodeNotInTheList()
+        Dim f As S05F_PhieuThuTien = Thu("TM")
+        Pick(f.cboLoaiPhieu, "TTK")
+        Type(f.gTM, 1, "MaPhi", "ZZ")
+        Modal(Sub() Press(f.gTM, Keys.Enter), Search("ZZ", pick:=False))
+        Assert.Equal({"", "MaPhi"}, {f.gTM(1, "MaPhi").ToString, f.gTM.Cols(f.gTM.Col).Name})
+        Lookup(f.gTM, 1, "MaPhi", "CP01")
+        Type(f.gTM, 1, "BoPhan", "ZZ")
+        Modal(Sub() Press(f.gTM, Keys.Enter), Search("ZZ", pick:=False))
+        Assert.Equal({"CP01", "", "BoPhan"}, {f.gTM(1, "MaPhi").ToString, f.gTM(1, "BoPhan").ToString, f.gTM.Cols(f.gTM.Col).Name})
+        Pick(f.cboLoaiPhieu, "TKH")
+        Type(f.gKH, 1, "MaKH", "ZZ")
+        Modal(Sub() Press(f.gKH, Keys.Enter), Search("ZZ", pick:=False))
+        Assert.Equal("", f.gKH(1, "MaKH").ToString)
+    End Sub
+
+    <Fact>
+    Public Sub InvoicePickerFillsTheLineAndKeepsThePickedInvoice()
+        Dim f As S05F_PhieuChiTien = Chi("TM")
+        Pick(f.cboLoaiPhieu, "CCN")
+        Pick(f.cboMaKH, "NCC02")
+        Lookup(f.gCN, 1, "MaHD2", "MH0003")
+        Assert.Equal({"MH0003", "HDM003", "HDMH", "4500000,00", "TienTT"},
+                     {f.gCN(1, "MaHD2"), f.gCN(1, "MaHD"), f.gCN(1, "LoaiCT"), f.gCN(1, "TienCL").ToString, f.gCN.Cols(f.gCN.Col).Name})
+        Type(f.gCN, 2, "MaHD2", "XX")
+        Modal(Sub() Press(f.gCN, Keys.Enter), Search("XX", pick:=False))
+        Assert.Equal("", f.gCN(2, "MaHD2").ToString)
+    End Sub
+End Class
