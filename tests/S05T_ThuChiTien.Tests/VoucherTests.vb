@@ -89,7 +89,7 @@ Public Class VoucherTests
         Assert.Equal("Lưu thành công!", Messages(1))
         Assert.Equal(2, Saved(id1, "CN").Rows.Count)
         Dim owed As DataTable = f.LayDSHoaDon("NCC01")
-        Assert.Equal("MH0002|1000000,00", String.Join(";", owed.Rows.Cast(Of DataRow)().Select(Function(r) r("MaPhieu2") & "|" & r("TienCL"))))
+        Assert.Equal("MH0002|1000000,00", String.Join(";", owed.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("MaPhieu2")) & "|" & CStr(r("TienCL")))))
     End Sub
 
     <Fact>
@@ -124,7 +124,7 @@ Public Class VoucherTests
         Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
         Dim h As DataRow = Saved(id1).Rows(0)
         Assert.Equal({"BN-TAY-01", "CKH", "CK", "Chi", "750000,00"}, {h("ID2"), h("LoaiPhieu"), h("HinhThuc"), h("ThuChi"), h("TongThanhToan").ToString})
-        Assert.Equal("KH01", Saved(id1, "KH").Rows(0)("MaKH"))
+        Assert.Equal("KH01", CStr(Saved(id1, "KH").Rows(0)("MaKH")))
     End Sub
 
     <Fact>
@@ -167,5 +167,106 @@ Public Class VoucherTests
         Type(f.gCN, 2, "MaHD2", "XX")
         Modal(Sub() Press(f.gCN, Keys.Enter), Search("XX", pick:=False))
         Assert.Equal("", f.gCN(2, "MaHD2").ToString)
+    End Sub
+
+    <Fact>
+    Public Sub OpenedVoucherShowsItsLinesAndSavesAnEdit()
+        Dim f As S05F_PhieuChiTien = Show(New S05F_PhieuChiTien("CT000001", "TM", o, New sg_Sercurity.sg_Sercurity("admin", "v"), "v", "admin"))
+        Assert.Equal({"PC0001", "CTK", "NCC02", "300000"}, {f.txtID2.aaText, f.cboLoaiPhieu.aaValueCode, f.cboMaKH.aaValueCode, f.txtTongThanhToan.aaText})
+        Assert.True(f.gTM.Visible)
+        Assert.Equal({"CP03", "Tiền điện nước"}, {f.gTM(1, "MaPhi"), f.gTM(1, "TenPhi")})
+        Assert.False(f.btnF4.Enabled)
+        Press(f, Keys.F2)
+        f.txtLyDo.aaText = "Chi tiền điện nước tháng này"
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Assert.Equal({"Chi tiền điện nước tháng này", "300000,00"}, {Saved("CT000001").Rows(0)("LyDo"), Saved("CT000001").Rows(0)("TongTien").ToString})
+        Assert.Equal(1, Saved("CT000001", "TM").Rows.Count)
+        Press(f, Keys.F3)
+        Assert.Equal(New sys_COUNTER.sys_cCounter().aaGetCounter("PhieuChiTien"), f.txtID2.aaText)
+    End Sub
+
+    <Fact>
+    Public Sub CancelledVoucherIsMarkedWithItsLinesAndLeavesTheList()
+        Dim f As S05F_PhieuThuTien = Thu("NH")
+        Dim id1 As String = f.txtID1.aaText, id2 As String = f.txtID2.aaText
+        Pick(f.cboLoaiPhieu, "TKH")
+        Pick(f.cboHinhThuc, "CK")
+        Pick(f.cboMaKH, "KH01")
+        Lookup(f.gKH, 1, "MaKH", "KH01")
+        Type(f.gKH, 1, "TongTien", "250000")
+        Press(f.gKH, Keys.Enter)
+        Modal(Sub() Press(f, Keys.F4), Answer(DialogResult.OK))
+        Modal(Sub() Press(f, Keys.F5), Answer(DialogResult.Yes), Answer(DialogResult.OK))
+        Assert.Equal({"Lưu thành công!", "Bạn có chắc muốn xoá: " & id2 & " ?", "Xoá thành công!"}, Messages)
+        Assert.False(f.Visible)
+        Assert.Equal({True, True}, {Saved(id1).Rows(0)("Huy"), Saved(id1, "KH").Rows(0)("Huy")})
+        o.Add_NewCommand("S05S_GetList_PhieuThuTien", cmdType.StoredProcedure)
+        For Each p In {"@TuNgay", "@DenNgay"}
+            o.Add_MyParametersCommand(p, SqlDbType.NVarChar, sys_Utility.sys_Utility.DateForSQL(Now))
+        Next
+        For Each p In {"@LoaiPhieu", "@MaPhieu", "@HinhThuc", "@MaNV", "@MaKH", "@LoaiHT"}
+            o.Add_MyParametersCommand(p, SqlDbType.NVarChar, "")
+        Next
+        o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, "v")
+        o.Add_MyParametersCommand("@Loai", SqlDbType.NVarChar, 0)
+        Assert.DoesNotContain(id1, o.ExecCommand_ReturnTable(o.Get_NewCommand).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("ID1"))))
+    End Sub
+
+    <Fact>
+    Public Sub PrintShowsCompanyVoucherCustomerEmployeeAndAmountInWords()
+        Dim f As S05F_PhieuThuTien = Show(New S05F_PhieuThuTien("TT000002", "TM", o, New sg_Sercurity.sg_Sercurity("admin", "v"), "v", "admin"))
+        Press(f, Keys.F9)
+        Dim report As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "S05F_PhieuThuTien_Mat")
+        opened.Add(report)
+        Dim text As String = report.Controls(0).Text
+        For Each shown In {"CompanyName: Công ty TNHH Thương mại An Phát", "ID2: PT0002", "TenKH: Công ty CP Hoàng Long",
+                           "TenNVLap: Trần Thị Lan", "TienChu: Một triệu một trăm nghìn đồng", "MaKH: KH02", "FormatDate: dd/MM/yyyy"}
+            Assert.Contains(shown, text)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithChangesAsksFirst()
+        Dim f As S05F_PhieuThuTien = Thu("TM")
+        Modal(AddressOf f.Close, Answer(DialogResult.No))
+        Assert.True(f.Visible)
+        Modal(AddressOf f.Close, Answer(DialogResult.Yes))
+        Assert.False(f.Visible)
+        Assert.Equal({S05M_ThuChiTien.MsgCloseV, S05M_ThuChiTien.MsgCloseV}, Messages)
+    End Sub
+
+    <Fact>
+    Public Sub KeptGridLayoutIsUsedNextTime()
+        Dim f As S05F_PhieuChiTien = Chi("TM")
+        Pick(f.cboLoaiPhieu, "CTK")
+        f.gTM.Cols("TenPhi").Width = 321
+        Press(f, Keys.F11)
+        Dim again As S05F_PhieuChiTien = Chi("TM")
+        Pick(again.cboLoaiPhieu, "CTK")
+        Assert.Equal(321, again.gTM.Cols("TenPhi").Width)
+    End Sub
+
+    <Fact>
+    Public Sub LinkReloadsTheCatalogs()
+        Dim f As S05F_PhieuThuTien = Thu("TM")
+        o.Add_NewCommand("insert into S00T_DoiTuong (MaDT, TenDT) values (@MaDT, @TenDT)", cmdType.Text)
+        o.Add_MyParametersCommand("@MaDT", SqlDbType.NVarChar, "KH" & Now.Ticks Mod 100000000)
+        o.Add_MyParametersCommand("@TenDT", SqlDbType.NVarChar, "Khách mới")
+        o.ExecCommand_NoReturn(o.Get_NewCommand)
+        f.cboMaKH.aaValueName = "Khách mới"
+        Assert.Equal("", f.cboMaKH.aaValueCode)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.LinkLabel1, {New LinkLabelLinkClickedEventArgs(f.LinkLabel1.Links(0))})
+        f.cboMaKH.aaValueName = "Khách mới"
+        Assert.StartsWith("KH", f.cboMaKH.aaValueCode)
+    End Sub
+
+    <Fact>
+    Public Sub UserSeesTheirEmployeeAndDeniedButtonsStayDisabled()
+        Dim f As S05F_PhieuThuTien = Thu("TM", "ketoan")
+        Assert.Equal({"NV02", "Lê Văn Hùng"}, {f.cboMaNV.aaValueCode, f.cboMaNV.aaValueName})
+        Dim seen As S05F_PhieuThuTien = Show(New S05F_PhieuThuTien("TT000002", "TM", o, New sg_Sercurity.sg_Sercurity("ketoan", "v"), "v", "ketoan"))
+        Assert.Equal({True, False}, {seen.btnF2.Enabled, seen.btnF5.Enabled})
+        Press(seen, Keys.F5)
+        Assert.Empty(Messages)
     End Sub
 End Class
