@@ -35,6 +35,27 @@ Namespace sys_InheritsForm
                 .Font = New Font("Microsoft Sans Serif", If(bounds.Width < 30, 6.75F, 8.25F))}
         End Function
 
+        Private loading, closeAfterLoad As Boolean
+
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            loading = True
+            Try
+                MyBase.OnLoad(e)
+            Finally
+                loading = False
+            End Try
+            If closeAfterLoad Then BeginInvoke(New MethodInvoker(AddressOf MyBase.Close))
+        End Sub
+
+        ''' <summary>
+        ''' Closes the form. The screens close themselves in Load when they cannot open (a cancelled
+        ''' filter, a failed read); Mono would dispose the form in the middle of showing it, so a close
+        ''' asked for in Load happens once the form is shown, as on Windows.
+        ''' </summary>
+        Public Shadows Sub Close()
+            If loading Then closeAfterLoad = True Else MyBase.Close()
+        End Sub
+
         ' Runs after the derived forms' KeyDown handlers; a key they handled is left alone.
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
