@@ -2,16 +2,15 @@ Namespace sg_Controls
     ''' <summary>A caption label, a combo of codes and a read-only box with the chosen name. The list
     ''' shows Code, Name and up to three more columns of aaDataSource side by side.</summary>
     Public Class sg_ComboTwoCol
-        Inherits UserControl
+        Inherits sg_LabelControl
 
-        Private ReadOnly lbl As New Label With {.Dock = DockStyle.Left, .Width = 100, .TextAlign = ContentAlignment.MiddleLeft}
         Private WithEvents cbo As New ComboBox With {.Dock = DockStyle.Left, .Width = 100, .DrawMode = DrawMode.OwnerDrawFixed}
         Private ReadOnly txtName As New TextBox With {.Dock = DockStyle.Fill, .ReadOnly = True, .TabStop = False}
         Private ReadOnly btnAdd As New Button With {.Dock = DockStyle.Right, .Width = 24, .Text = "+", .TabStop = False, .Visible = False}
         Private table As DataTable
         Private rows As DataRow() = {}
         Private chosen As DataRow
-        Private visibleText As Boolean = True, visibleAddNew As Boolean
+        Private visibleAddNew As Boolean
 
         ''' <summary>The user picked a row (from the list, or by typing a code and leaving or pressing Enter).</summary>
         Public Event aaItemSelected(sender As Object, e As EventArgs)
@@ -19,54 +18,21 @@ Namespace sg_Controls
         Public Event aaItemChanged(sender As Object, e As EventArgs)
 
         Public Sub New()
-            Controls.AddRange({txtName, btnAdd, cbo, lbl})
+            lineBox = txtName
+            AddParts(cbo, txtName, btnAdd)
         End Sub
 
-        Public Property aaAcceptNextControl As Boolean = True
         Public Property aaField3 As String = ""
         Public Property aaField4 As String = ""
         Public Property aaField5 As String = ""
         ''' <summary>Widths of the list's Name, aaField3, aaField4 and aaField5 columns.</summary>
         Public Property aaListColWidth As String = "100,100,100,100"
 
-        Public Property aaLabel As String
-            Get
-                Return lbl.Text
-            End Get
-            Set(value As String)
-                lbl.Text = value
-            End Set
-        End Property
-
-        Public Property aaLabelWidth As Integer
-            Get
-                Return lbl.Width
-            End Get
-            Set(value As Integer)
-                lbl.Width = value
-            End Set
-        End Property
-
-        Public Property aaForeColorLabel As Color
-            Get
-                Return lbl.ForeColor
-            End Get
-            Set(value As Color)
-                lbl.ForeColor = value
-            End Set
-        End Property
-
-        ''' <summary>Shows the name box beside the code (False: the code combo takes its place).</summary>
-        Public Property aaVisibleText As Boolean
-            Get
-                Return visibleText
-            End Get
-            Set(value As Boolean)
-                visibleText = value
-                txtName.Visible = value
-                cbo.Dock = If(value, DockStyle.Left, DockStyle.Fill)
-            End Set
-        End Property
+        ''' <summary>aaVisibleText shows the name box beside the code (False: the code combo takes its place).</summary>
+        Protected Overrides Sub ShowText(ByVal visible As Boolean)
+            txtName.Visible = visible
+            cbo.Dock = If(visible, DockStyle.Left, DockStyle.Fill)
+        End Sub
 
         Public Property aaVisibleAddNew As Boolean
             Get
@@ -94,17 +60,6 @@ Namespace sg_Controls
             End Get
             Set(value As Integer)
                 cbo.MaxDropDownItems = value
-            End Set
-        End Property
-
-        ''' <summary>A line under the control in place of the boxes' borders.</summary>
-        Public Property aaBorderLine As Boolean
-            Get
-                Return txtName.BorderStyle = BorderStyle.None
-            End Get
-            Set(value As Boolean)
-                txtName.BorderStyle = If(value, BorderStyle.None, BorderStyle.Fixed3D)
-                Invalidate()
             End Set
         End Property
 
@@ -201,10 +156,7 @@ Namespace sg_Controls
         Private Sub cbo_KeyDown(sender As Object, e As KeyEventArgs) Handles cbo.KeyDown
             If e.KeyCode <> Keys.Enter Then Return
             CommitTypedCode()
-            If aaAcceptNextControl Then
-                e.SuppressKeyPress = True
-                FindForm()?.SelectNextControl(cbo, True, True, True, True)
-            End If
+            MoveNext(e)
         End Sub
 
         ' The list's columns: Code, Name, then aaField3..aaField5 where the table has them.
@@ -247,15 +199,5 @@ Namespace sg_Controls
             If source IsNot Nothing AndAlso source IsNot cbo AndAlso source.Parent Is cbo Then Return False
             Return MyBase.ProcessKeyPreview(m)
         End Function
-
-        Protected Overrides Sub OnGotFocus(e As EventArgs)
-            MyBase.OnGotFocus(e)
-            cbo.Focus()
-        End Sub
-
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            MyBase.OnPaint(e)
-            If aaBorderLine Then e.Graphics.DrawLine(SystemPens.ControlDark, cbo.Left, Height - 1, Width, Height - 1)
-        End Sub
     End Class
 End Namespace

@@ -4,44 +4,24 @@ Namespace sg_Controls
     ''' <summary>A caption label beside a text box. As a number box (aaOnlyNumber) it shows its value
     ''' formatted in the current culture and gives it back as plain number text ("0" when empty).</summary>
     Public Class sg_TextBox
-        Inherits UserControl
+        Inherits sg_LabelControl
 
-        Private ReadOnly lbl As New Label With {.Dock = DockStyle.Left, .Width = 100, .TextAlign = ContentAlignment.MiddleLeft}
         Private WithEvents txt As New TextBox With {.Dock = DockStyle.Fill}
-        Private labelSize As Integer = 10, visibleText As Boolean = True
+        Private labelSize As Integer = 10
 
         ''' <summary>KeyDown of the inner text box.</summary>
         Public Event aaKeyDown(sender As Object, e As KeyEventArgs)
 
         Public Sub New()
-            Controls.Add(txt)
-            Controls.Add(lbl)
+            lineBox = txt
+            AddParts(txt)
         End Sub
 
-        Public Property aaAcceptNextControl As Boolean = True
         Public Property aaSelectAllFocus As Boolean
         Public Property aaOnlyNumber As Boolean
         Public Property aaDecimalPoint As Boolean
         Public Property aaFormatThousands As Boolean = True
         Public Property aaCustomFormat As String = "##,##0.########"
-
-        Public Property aaLabel As String
-            Get
-                Return lbl.Text
-            End Get
-            Set(value As String)
-                lbl.Text = value
-            End Set
-        End Property
-
-        Public Property aaLabelWidth As Integer
-            Get
-                Return lbl.Width
-            End Get
-            Set(value As Integer)
-                lbl.Width = value
-            End Set
-        End Property
 
         ''' <summary>Font size of the label, in points.</summary>
         Public Property aaLabelSize As Integer
@@ -51,26 +31,6 @@ Namespace sg_Controls
             Set(value As Integer)
                 labelSize = value
                 lbl.Font = New Font(lbl.Font.FontFamily, value)
-            End Set
-        End Property
-
-        Public Property aaForeColorLabel As Color
-            Get
-                Return lbl.ForeColor
-            End Get
-            Set(value As Color)
-                lbl.ForeColor = value
-            End Set
-        End Property
-
-        ''' <summary>Shows the label (False hides it).</summary>
-        Public Property aaVisibleText As Boolean
-            Get
-                Return visibleText
-            End Get
-            Set(value As Boolean)
-                visibleText = value
-                lbl.Visible = value
             End Set
         End Property
 
@@ -119,17 +79,6 @@ Namespace sg_Controls
             End Set
         End Property
 
-        ''' <summary>A line under the box in place of its border.</summary>
-        Public Property aaBorderLine As Boolean
-            Get
-                Return txt.BorderStyle = BorderStyle.None
-            End Get
-            Set(value As Boolean)
-                txt.BorderStyle = If(value, BorderStyle.None, BorderStyle.Fixed3D)
-                Invalidate()
-            End Set
-        End Property
-
         ''' <summary>The text; for a number box the plain number in the current culture, "0" when empty.</summary>
         Public Property aaText As String
             Get
@@ -172,20 +121,7 @@ Namespace sg_Controls
         Private Sub txt_KeyDown(sender As Object, e As KeyEventArgs) Handles txt.KeyDown
             RaiseEvent aaKeyDown(Me, e)
             ' A handler that moved the focus (e.g. into a grid) keeps it there.
-            If e.KeyCode = Keys.Enter AndAlso aaAcceptNextControl AndAlso Not txt.Multiline AndAlso txt.Focused Then
-                e.SuppressKeyPress = True
-                FindForm()?.SelectNextControl(txt, True, True, True, True)
-            End If
-        End Sub
-
-        Protected Overrides Sub OnGotFocus(e As EventArgs)
-            MyBase.OnGotFocus(e)
-            txt.Focus()
-        End Sub
-
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            MyBase.OnPaint(e)
-            If aaBorderLine Then e.Graphics.DrawLine(SystemPens.ControlDark, txt.Left, Height - 1, Width, Height - 1)
+            If Not txt.Multiline AndAlso txt.Focused Then MoveNext(e)
         End Sub
     End Class
 End Namespace
