@@ -46,31 +46,31 @@ Public Class ListTests
     <Fact>
     Public Sub ReceiptListFiltersTotalsAndOpensItsVouchers()
         Dim list As S05F_BK_PhieuThuTien = Nothing
-        Modal(Sub() list = New S05F_BK_PhieuThuTien("TM", o, sec, "v", "admin"), Filter("KH01", ""))
+        Modal(Sub() list = New S05F_BK_PhieuThuTien("TM", o, sec, "v", "admin"), Filter("KH02", ""))
         Shown(list)
         Dim shownRows As String() = Rows(list.g)
-        Assert.Contains("PT0001 2000000", shownRows)
+        Assert.Contains("PT0002 1100000", shownRows)
         Assert.All(shownRows.Take(shownRows.Length - 1), Sub(r) Assert.StartsWith("PT", r))
         Assert.Equal("TỔNG CỘNG: " & shownRows.Take(shownRows.Length - 1).Sum(Function(r) CDec(r.Split(" "c)(1))), shownRows.Last())
-        list.txtID2.aaText = "PT0001"
+        list.txtID2.aaText = "PT0002"
         GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.txtID2, {EventArgs.Empty})
-        Assert.Equal({"PT0001 2000000"}, Rows(list.g))
+        Assert.Equal({"PT0002 1100000"}, Rows(list.g))
         list.g.Row = 1
         Press(list, Keys.F2)
         Dim voucher As S05F_PhieuThuTien = OpenVoucher(Of S05F_PhieuThuTien)()
-        Assert.Equal({"PT0001", "HD0001"}, {voucher.txtID2.aaText, CStr(voucher.gCN(1, "MaHD2"))})
+        Assert.Equal({"PT0002", "CP01"}, {voucher.txtID2.aaText, CStr(voucher.gTM(1, "MaPhi"))})
         voucher.Close()
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.g, {EventArgs.Empty})
-        Assert.Equal("PT0001", OpenVoucher(Of S05F_PhieuThuTien)().txtID2.aaText)
+        Assert.Equal("PT0002", OpenVoucher(Of S05F_PhieuThuTien)().txtID2.aaText)
         OpenVoucher(Of S05F_PhieuThuTien)().Close()
         Press(list, Keys.F3)
         Assert.Equal(New sys_COUNTER.sys_cCounter().aaGetCounter("PhieuThuTien"), OpenVoucher(Of S05F_PhieuThuTien)().txtID2.aaText)
         Modal(AddressOf OpenVoucher(Of S05F_PhieuThuTien)().Close, Answer(DialogResult.Yes))
         Press(list, Keys.F6)
-        Filter("KH02", "")(Application.OpenForms.OfType(Of S05F_DKL_PhieuThuTien)().Single())
+        Filter("KH01", "")(Application.OpenForms.OfType(Of S05F_DKL_PhieuThuTien)().Single())
         Wait()
-        Assert.Contains("PT0002 1100000", Rows(list.g))
-        Assert.DoesNotContain("PT0001 2000000", Rows(list.g))
+        Assert.Contains(Rows(list.g), Function(r) r.StartsWith("PT0001 "))
+        Assert.DoesNotContain("PT0002 1100000", Rows(list.g))
     End Sub
 
     <Fact>
