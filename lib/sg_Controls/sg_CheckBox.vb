@@ -10,7 +10,7 @@ Namespace sg_Controls
             Get
                 Return Checked
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 Checked = value
             End Set
         End Property
@@ -19,12 +19,12 @@ Namespace sg_Controls
             Get
                 Return Text
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 Text = value
             End Set
         End Property
 
-        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.KeyCode = Keys.Enter AndAlso (aaEnterNextControl OrElse aaAcceptNextControl) Then
                 e.SuppressKeyPress = True

@@ -13,9 +13,9 @@ Namespace sg_Controls
         Private visibleAddNew As Boolean
 
         ''' <summary>The user picked a row (from the list, or by typing a code and leaving or pressing Enter).</summary>
-        Public Event aaItemSelected(sender As Object, e As EventArgs)
+        Public Event aaItemSelected(ByVal sender As Object, ByVal e As EventArgs)
         ''' <summary>The chosen row changed in any way, also from code.</summary>
-        Public Event aaItemChanged(sender As Object, e As EventArgs)
+        Public Event aaItemChanged(ByVal sender As Object, ByVal e As EventArgs)
 
         Public Sub New()
             lineBox = txtName
@@ -38,7 +38,7 @@ Namespace sg_Controls
             Get
                 Return visibleAddNew
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 visibleAddNew = value
                 btnAdd.Visible = value
             End Set
@@ -49,7 +49,7 @@ Namespace sg_Controls
             Get
                 Return cbo.Width
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 cbo.Width = value
             End Set
         End Property
@@ -58,7 +58,7 @@ Namespace sg_Controls
             Get
                 Return cbo.MaxDropDownItems
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 cbo.MaxDropDownItems = value
             End Set
         End Property
@@ -68,7 +68,7 @@ Namespace sg_Controls
             Get
                 Return table
             End Get
-            Set(value As DataTable)
+            Set(ByVal value As DataTable)
                 table = value
                 rows = If(value Is Nothing, {}, value.Rows.Cast(Of DataRow)().ToArray())
                 cbo.BeginUpdate()
@@ -85,7 +85,7 @@ Namespace sg_Controls
             Get
                 Return If(chosen Is Nothing, "", chosen("Code").ToString())
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 Choose(Find("Code", value))
             End Set
         End Property
@@ -95,7 +95,7 @@ Namespace sg_Controls
             Get
                 Return If(chosen Is Nothing, "", chosen("Name").ToString())
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 Choose(Find("Name", value))
             End Set
         End Property
@@ -105,17 +105,17 @@ Namespace sg_Controls
             Get
                 Return Array.IndexOf(rows, chosen)
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 Choose(value)
             End Set
         End Property
 
-        Private Function Find(column As String, value As String) As Integer
+        Private Function Find(ByVal column As String, ByVal value As String) As Integer
             Dim v = If(value, "").Trim()
             Return Array.FindIndex(rows, Function(r) String.Equals(r(column).ToString().Trim(), v, StringComparison.OrdinalIgnoreCase))
         End Function
 
-        Private Sub Choose(i As Integer)
+        Private Sub Choose(ByVal i As Integer)
             If i < 0 OrElse i >= rows.Length Then i = -1
             cbo.SelectedIndex = i
             Sync()
@@ -131,11 +131,11 @@ Namespace sg_Controls
             RaiseEvent aaItemChanged(Me, EventArgs.Empty)
         End Sub
 
-        Private Sub cbo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo.SelectedIndexChanged
+        Private Sub cbo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbo.SelectedIndexChanged
             Sync()
         End Sub
 
-        Private Sub cbo_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cbo.SelectionChangeCommitted
+        Private Sub cbo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles cbo.SelectionChangeCommitted
             Sync()
             RaiseEvent aaItemSelected(Me, EventArgs.Empty)
         End Sub
@@ -149,11 +149,11 @@ Namespace sg_Controls
             If chosen IsNot before Then RaiseEvent aaItemSelected(Me, EventArgs.Empty)
         End Sub
 
-        Private Sub cbo_Leave(sender As Object, e As EventArgs) Handles cbo.Leave
+        Private Sub cbo_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles cbo.Leave
             CommitTypedCode()
         End Sub
 
-        Private Sub cbo_KeyDown(sender As Object, e As KeyEventArgs) Handles cbo.KeyDown
+        Private Sub cbo_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cbo.KeyDown
             If e.KeyCode <> Keys.Enter Then Return
             CommitTypedCode()
             MoveNext(e)
@@ -175,12 +175,12 @@ Namespace sg_Controls
         End Function
 
         ' Mono sizes the list before it raises DropDown, so the width is kept up to date beforehand.
-        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
             MyBase.OnLayout(e)
             cbo.DropDownWidth = Math.Max(cbo.Width, ListColumns().Sum(Function(c) c.Value))
         End Sub
 
-        Private Sub cbo_DrawItem(sender As Object, e As DrawItemEventArgs) Handles cbo.DrawItem
+        Private Sub cbo_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles cbo.DrawItem
             e.DrawBackground()
             If e.Index < 0 OrElse e.Index >= rows.Length Then Return
             Dim x = e.Bounds.X

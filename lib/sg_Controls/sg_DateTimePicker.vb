@@ -16,12 +16,12 @@ Namespace sg_Controls
             Get
                 Return dtp.Value
             End Get
-            Set(value As Date)
+            Set(ByVal value As Date)
                 dtp.Value = value
             End Set
         End Property
 
-        Private Sub dtp_KeyDown(sender As Object, e As KeyEventArgs) Handles dtp.KeyDown
+        Private Sub dtp_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles dtp.KeyDown
             MoveNext(e)
         End Sub
     End Class

@@ -26,7 +26,7 @@ Namespace sg_Controls
             Get
                 Return lbl.Text
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 lbl.Text = value
             End Set
         End Property
@@ -35,7 +35,7 @@ Namespace sg_Controls
             Get
                 Return lbl.Width
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 lbl.Width = value
             End Set
         End Property
@@ -44,7 +44,7 @@ Namespace sg_Controls
             Get
                 Return lbl.ForeColor
             End Get
-            Set(value As Color)
+            Set(ByVal value As Color)
                 lbl.ForeColor = value
             End Set
         End Property
@@ -54,7 +54,7 @@ Namespace sg_Controls
             Get
                 Return visibleText
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 visibleText = value
                 ShowText(value)
             End Set
@@ -69,7 +69,7 @@ Namespace sg_Controls
             Get
                 Return borderLine
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 borderLine = value
                 If lineBox IsNot Nothing Then lineBox.BorderStyle = If(value, BorderStyle.None, BorderStyle.Fixed3D)
                 Invalidate()
@@ -84,12 +84,12 @@ Namespace sg_Controls
             Return True
         End Function
 
-        Protected Overrides Sub OnGotFocus(e As EventArgs)
+        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
             MyBase.OnGotFocus(e)
             input.Focus()
         End Sub
 
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             MyBase.OnPaint(e)
             If aaBorderLine Then e.Graphics.DrawLine(SystemPens.ControlDark, input.Left, Height - 1, Width, Height - 1)
         End Sub

@@ -10,7 +10,7 @@ Namespace sg_Controls
         Private labelSize As Integer = 10
 
         ''' <summary>KeyDown of the inner text box.</summary>
-        Public Event aaKeyDown(sender As Object, e As KeyEventArgs)
+        Public Event aaKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
 
         Public Sub New()
             lineBox = txt
@@ -28,7 +28,7 @@ Namespace sg_Controls
             Get
                 Return labelSize
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 labelSize = value
                 lbl.Font = New Font(lbl.Font.FontFamily, value)
             End Set
@@ -38,7 +38,7 @@ Namespace sg_Controls
             Get
                 Return txt.Font
             End Get
-            Set(value As Font)
+            Set(ByVal value As Font)
                 txt.Font = value
             End Set
         End Property
@@ -47,7 +47,7 @@ Namespace sg_Controls
             Get
                 Return txt.ForeColor
             End Get
-            Set(value As Color)
+            Set(ByVal value As Color)
                 txt.ForeColor = value
             End Set
         End Property
@@ -56,7 +56,7 @@ Namespace sg_Controls
             Get
                 Return txt.TextAlign
             End Get
-            Set(value As HorizontalAlignment)
+            Set(ByVal value As HorizontalAlignment)
                 txt.TextAlign = value
             End Set
         End Property
@@ -65,7 +65,7 @@ Namespace sg_Controls
             Get
                 Return txt.Multiline
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 txt.Multiline = value
             End Set
         End Property
@@ -74,7 +74,7 @@ Namespace sg_Controls
             Get
                 Return txt.ReadOnly
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 txt.ReadOnly = value
             End Set
         End Property
@@ -85,24 +85,24 @@ Namespace sg_Controls
                 If Not aaOnlyNumber Then Return txt.Text
                 Return ParseNumber(txt.Text).ToString(CultureInfo.CurrentCulture)
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 txt.Text = If(aaOnlyNumber, Formatted(ParseNumber(value)), value)
             End Set
         End Property
 
-        Private Shared Function ParseNumber(s As String) As Decimal
+        Private Shared Function ParseNumber(ByVal s As String) As Decimal
             Dim v As Decimal
             Decimal.TryParse(s, NumberStyles.Number, CultureInfo.CurrentCulture, v)
             Return v
         End Function
 
-        Private Function Formatted(v As Decimal) As String
+        Private Function Formatted(ByVal v As Decimal) As String
             Dim f = If(aaCustomFormat, "")
             If Not aaFormatThousands Then f = f.Replace(",", "")
             Return v.ToString(If(f = "", "G", f), CultureInfo.CurrentCulture)
         End Function
 
-        Private Sub txt_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt.KeyPress
+        Private Sub txt_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txt.KeyPress
             If Not aaOnlyNumber OrElse Char.IsControl(e.KeyChar) OrElse Char.IsDigit(e.KeyChar) Then Return
             Dim nf = NumberFormatInfo.CurrentInfo, c = e.KeyChar.ToString()
             If c = nf.NegativeSign Then Return
@@ -110,15 +110,15 @@ Namespace sg_Controls
             e.Handled = True
         End Sub
 
-        Private Sub txt_Leave(sender As Object, e As EventArgs) Handles txt.Leave
+        Private Sub txt_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles txt.Leave
             If aaOnlyNumber Then aaText = aaText
         End Sub
 
-        Private Sub txt_Enter(sender As Object, e As EventArgs) Handles txt.Enter
+        Private Sub txt_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles txt.Enter
             If aaSelectAllFocus Then txt.SelectAll()
         End Sub
 
-        Private Sub txt_KeyDown(sender As Object, e As KeyEventArgs) Handles txt.KeyDown
+        Private Sub txt_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txt.KeyDown
             RaiseEvent aaKeyDown(Me, e)
             ' A handler that moved the focus (e.g. into a grid) keeps it there.
             If Not txt.Multiline AndAlso txt.Focused Then MoveNext(e)

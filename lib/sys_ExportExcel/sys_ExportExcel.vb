@@ -11,14 +11,14 @@ Namespace sys_ExportExcel
         Private ReadOnly showResult As Boolean
 
         ' showResult: CreateTemplate_Destroy shows the finished workbook to the user, else closes Excel.
-        Public Sub New(formatNum As String, formatDate As String, showResult As Boolean)
+        Public Sub New(ByVal formatNum As String, ByVal formatDate As String, ByVal showResult As Boolean)
             Me.formatNum = formatNum
             Me.formatDate = formatDate
             Me.showResult = showResult
         End Sub
 
         ' Copies the template to fileName (replacing an old file) and opens the copy in app.
-        Public Sub CreateTemplate(fileName As String, templateName As String, ByRef app As Excel.Application,
+        Public Sub CreateTemplate(ByVal fileName As String, ByVal templateName As String, ByRef app As Excel.Application,
                                   ByRef wb As Excel.Workbook, ByRef sh As Excel.Sheets, Optional sheet As Integer = 1)
             Directory.CreateDirectory(Path.GetDirectoryName(fileName))
             File.Copy(templateName, fileName, True)
@@ -28,7 +28,7 @@ Namespace sys_ExportExcel
         End Sub
 
         ' Inserts count rows at atRow, formatted like the row above.
-        Public Sub InsertRow(app As Excel.Application, wb As Excel.Workbook, sh As Excel.Sheets,
+        Public Sub InsertRow(ByVal app As Excel.Application, ByVal wb As Excel.Workbook, ByVal sh As Excel.Sheets,
                              atRow As Integer, count As Integer, sheet As Integer)
             Dim ws As Excel.Worksheet = sh(sheet)
             ws.Rows((atRow + 1) & ":" & (atRow + count)).Insert()
@@ -38,7 +38,7 @@ Namespace sys_ExportExcel
         ' through to that row/col (either one alone keeps the other). hAlign takes Excel's XlHAlign values
         ' or the short codes 2 = left, 3 = center. fontName, fontColor and vAlign hold their positions
         ' only: no caller passes them and they are not applied.
-        Public Sub XuatDuLieu(app As Excel.Application, wb As Excel.Workbook, sh As Excel.Sheets,
+        Public Sub XuatDuLieu(ByVal app As Excel.Application, ByVal wb As Excel.Workbook, ByVal sh As Excel.Sheets,
                               value As Object, row As Integer, col As Integer,
                               Optional toRow As Integer = -1, Optional toCol As Integer = -1,
                               Optional fontName As String = "", Optional fontColor As Integer = 0,
@@ -71,7 +71,7 @@ Namespace sys_ExportExcel
             End Select
         End Sub
 
-        Private Sub WriteCell(cell As Excel.Range, v As Object)
+        Private Sub WriteCell(ByVal cell As Excel.Range, ByVal v As Object)
             Select Case If(v Is Nothing, TypeCode.Empty, Type.GetTypeCode(v.GetType()))
                 Case TypeCode.DateTime
                     cell.Value = v
@@ -97,7 +97,7 @@ Namespace sys_ExportExcel
             app = Nothing
         End Sub
 
-        Public Sub DeleteAllFileExcel(folder As String)
+        Public Sub DeleteAllFileExcel(ByVal folder As String)
             For Each f In Directory.GetFiles(folder)
                 File.Delete(f)
             Next

@@ -18,7 +18,7 @@ Namespace sys_InheritsForm
         Public Shadows Property AutoScaleMode As AutoScaleMode
 
         ''' <summary>The user asks to keep the grid layout (F11 or btnF11).</summary>
-        Public Event aaSaveFormatGrids(sender As Object, e As EventArgs)
+        Public Event aaSaveFormatGrids(ByVal sender As Object, ByVal e As EventArgs)
 
         Public Sub New()
             Font = New Font("Microsoft Sans Serif", 8.75F)     ' here the nearest in size to the design font at 9.75
@@ -30,14 +30,14 @@ Namespace sys_InheritsForm
             Controls.AddRange({btnF1, btnF11, btnESC})
         End Sub
 
-        Private Shared Function NewButton(text As String, bounds As Rectangle) As Button
+        Private Shared Function NewButton(ByVal text As String, ByVal bounds As Rectangle) As Button
             Return New Button With {.Text = text, .Bounds = bounds, .UseVisualStyleBackColor = True,
                 .Font = New Font("Microsoft Sans Serif", If(bounds.Width < 30, 6.75F, 8.25F))}
         End Function
 
         Private loading, closeAfterLoad As Boolean
 
-        Protected Overrides Sub OnLoad(e As EventArgs)
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             loading = True
             Try
                 MyBase.OnLoad(e)
@@ -57,7 +57,7 @@ Namespace sys_InheritsForm
         End Sub
 
         ' Runs after the derived forms' KeyDown handlers; a key they handled is left alone.
-        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
             If e.KeyCode = Keys.F11 AndAlso btnF11.Visible AndAlso btnF11.Enabled Then
@@ -67,11 +67,11 @@ Namespace sys_InheritsForm
             End If
         End Sub
 
-        Private Sub btnF11_Click(sender As Object, e As EventArgs) Handles btnF11.Click
+        Private Sub btnF11_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnF11.Click
             RaiseEvent aaSaveFormatGrids(Me, EventArgs.Empty)
         End Sub
 
-        Private Sub btnESC_Click(sender As Object, e As EventArgs) Handles btnESC.Click
+        Private Sub btnESC_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnESC.Click
             Close()
         End Sub
     End Class

@@ -33,13 +33,13 @@ Namespace C1.Win.C1FlexGrid
         Row
     End Enum
 
-    Public Delegate Sub RowColEventHandler(sender As Object, e As RowColEventArgs)
-    Public Delegate Sub KeyEditEventHandler(sender As Object, e As KeyEditEventArgs)
+    Public Delegate Sub RowColEventHandler(ByVal sender As Object, ByVal e As RowColEventArgs)
+    Public Delegate Sub KeyEditEventHandler(ByVal sender As Object, ByVal e As KeyEditEventArgs)
 
     Public Class RowColEventArgs
         Inherits EventArgs
 
-        Public Sub New(row As Integer, col As Integer)
+        Public Sub New(ByVal row As Integer, ByVal col As Integer)
             Me.Row = row
             Me.Col = col
         End Sub
@@ -51,7 +51,7 @@ Namespace C1.Win.C1FlexGrid
     Public Class KeyEditEventArgs
         Inherits RowColEventArgs
 
-        Public Sub New(row As Integer, col As Integer, keyCode As Keys)
+        Public Sub New(ByVal row As Integer, ByVal col As Integer, ByVal keyCode As Keys)
             MyBase.New(row, col)
             Me.KeyCode = keyCode
         End Sub
@@ -113,7 +113,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _allowAddNew
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 _allowAddNew = value
                 ShowRows()
             End Set
@@ -123,7 +123,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return If(MyBase.SelectionMode = DataGridViewSelectionMode.FullRowSelect, SelectionModeEnum.Row, SelectionModeEnum.Default)
             End Get
-            Set(value As SelectionModeEnum)
+            Set(ByVal value As SelectionModeEnum)
                 MyBase.SelectionMode = If(value = SelectionModeEnum.Row, DataGridViewSelectionMode.FullRowSelect, DataGridViewSelectionMode.CellSelect)
             End Set
         End Property
@@ -138,7 +138,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _table
             End Get
-            Set(value As Object)
+            Set(ByVal value As Object)
                 FinishEditing(False)
                 If _table IsNot Nothing Then RemoveHandler _table.DefaultView.ListChanged, AddressOf ShowRows
                 _table = CType(value, DataTable)
@@ -155,12 +155,12 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>The value of column colName in grid row row (DBNull on the new line).</summary>
-        Default Public Shadows Property Item(row As Integer, colName As String) As Object
+        Default Public Shadows Property Item(ByVal row As Integer, ByVal colName As String) As Object
             Get
                 Dim dr = DataRowAt(row)
                 Return If(dr Is Nothing, DBNull.Value, dr(colName))
             End Get
-            Set(value As Object)
+            Set(ByVal value As Object)
                 Dim dr = DataRowAt(row)
                 If dr IsNot Nothing Then
                     dr(colName) = value
@@ -178,7 +178,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex + 1)
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 SetCursor(value, If(Col < 0, Cols.Fixed, Col))
             End Set
         End Property
@@ -187,7 +187,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return If(CurrentCell Is Nothing, -1, CurrentCell.ColumnIndex)
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 SetCursor(Row, value)
             End Set
         End Property
@@ -204,7 +204,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _redraw
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 _redraw = value
                 If value Then Invalidate()
             End Set
@@ -215,7 +215,7 @@ Namespace C1.Win.C1FlexGrid
         ''' cell's text or, when key is given, with that key typed. Where the cell cannot be edited
         ''' (fixed or hidden column, AllowEditing False) only the cursor moves. True when an editor opened.
         ''' </summary>
-        Public Function StartEditing(row As Integer, col As Integer, Optional key As Char = ChrW(0)) As Boolean
+        Public Function StartEditing(ByVal row As Integer, ByVal col As Integer, Optional ByVal key As Char = ChrW(0)) As Boolean
             SetCursor(row, col)
             If Not AllowEditing OrElse col < Cols.Fixed OrElse Me.Row <> row OrElse Me.Col <> col Then Return False
             _editRow = row
@@ -228,7 +228,7 @@ Namespace C1.Win.C1FlexGrid
             Return True
         End Function
 
-        Public Sub SetCellStyle(row As Integer, col As Integer, style As CellStyle)
+        Public Sub SetCellStyle(ByVal row As Integer, ByVal col As Integer, ByVal style As CellStyle)
             Dim r = MyBase.Rows(row - 1)
             r.Cells(col).Style = style
             ' Mono draws no text that is taller than the cell: the row grows to the style's font.
@@ -240,7 +240,7 @@ Namespace C1.Win.C1FlexGrid
         ''' Enter raises KeyDownEdit (only Enter does) first when editing; the edit is committed after
         ''' the handlers return, and the cursor moves to the next visible column (MoveAcrossOut).
         ''' </summary>
-        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+        Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
             Select Case e.KeyData
                 Case Keys.Enter
                     If _editRow >= 0 Then
@@ -273,29 +273,29 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         ''' <summary>Typing on a cell opens the editor with the typed character.</summary>
-        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+        Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
             If _editRow < 0 AndAlso Row >= Rows.Fixed AndAlso Not Char.IsControl(e.KeyChar) Then
                 StartEditing(Row, Col, e.KeyChar)
             End If
         End Sub
 
-        Protected Overrides Sub OnScroll(e As ScrollEventArgs)
+        Protected Overrides Sub OnScroll(ByVal e As ScrollEventArgs)
             FinishEditing(True)
             MyBase.OnScroll(e)
         End Sub
 
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             If _redraw Then MyBase.OnPaint(e)
         End Sub
 
-        Protected Overrides Sub OnCellValueNeeded(e As DataGridViewCellValueEventArgs)
+        Protected Overrides Sub OnCellValueNeeded(ByVal e As DataGridViewCellValueEventArgs)
             If e.ColumnIndex >= Cols.Fixed AndAlso e.RowIndex < _table.DefaultView.Count Then
                 e.Value = _table.DefaultView(e.RowIndex).Row(Columns(e.ColumnIndex).Name)
             End If
         End Sub
 
-        Private Function AddColumn(name As String) As DataGridViewColumn
+        Private Function AddColumn(ByVal name As String) As DataGridViewColumn
             Dim c As New DataGridViewTextBoxColumn With {.Name = name, .HeaderText = name, .SortMode = DataGridViewColumnSortMode.NotSortable}
             Columns.Add(c)
             c.Tag = New Column(c)
@@ -309,18 +309,18 @@ Namespace C1.Win.C1FlexGrid
             Invalidate()
         End Sub
 
-        Private Sub ShowRows(sender As Object, e As ListChangedEventArgs)
+        Private Sub ShowRows(ByVal sender As Object, ByVal e As ListChangedEventArgs)
             ShowRows()
         End Sub
 
         ''' <summary>The DataRow behind grid row row; Nothing for the new line.</summary>
-        Private Function DataRowAt(row As Integer) As DataRow
+        Private Function DataRowAt(ByVal row As Integer) As DataRow
             If row - 1 = _table.DefaultView.Count Then Return Nothing
             Return _table.DefaultView(row - 1).Row
         End Function
 
         ''' <summary>Commits an open edit, then puts the cursor on (row, col), or clears it outside the grid.</summary>
-        Private Sub SetCursor(row As Integer, col As Integer)
+        Private Sub SetCursor(ByVal row As Integer, ByVal col As Integer)
             FinishEditing(True)
             If row < Rows.Fixed OrElse row >= Rows.Count OrElse col < 0 OrElse col >= Cols.Count Then
                 CurrentCell = Nothing
@@ -352,7 +352,7 @@ Namespace C1.Win.C1FlexGrid
         ''' culture (empty text is DBNull) and written to the row, and AfterEdit follows. A new line
         ''' that gets no value stays empty; text that does not convert leaves the cell as it was.
         ''' </summary>
-        Private Sub FinishEditing(commit As Boolean)
+        Private Sub FinishEditing(ByVal commit As Boolean)
             If _editRow < 0 Then Return
             Dim row = _editRow, col = _editCol
             _editRow = -1
@@ -382,7 +382,7 @@ Namespace C1.Win.C1FlexGrid
         Private _shown As Integer
         Private _visible As Boolean = True
 
-        Friend Sub New(c As DataGridViewColumn)
+        Friend Sub New(ByVal c As DataGridViewColumn)
             _c = c
             _shown = c.Width
         End Sub
@@ -403,7 +403,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _c.HeaderText
             End Get
-            Set(value As String)
+            Set(ByVal value As String)
                 _c.HeaderText = value
             End Set
         End Property
@@ -413,7 +413,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return If(_c.Width <> _shown, _c.Width, _width)
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 _width = value
                 If value > 0 Then _c.Width = Math.Max(value, _c.MinimumWidth)
                 _shown = _c.Width
@@ -425,7 +425,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _visible
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 _visible = value
                 _c.Visible = _visible AndAlso _width <> 0
             End Set
@@ -435,17 +435,17 @@ Namespace C1.Win.C1FlexGrid
     Public Class ColumnCollection
         Private ReadOnly _grid As DataGridView
 
-        Friend Sub New(grid As DataGridView)
+        Friend Sub New(ByVal grid As DataGridView)
             _grid = grid
         End Sub
 
-        Default Public ReadOnly Property Item(index As Integer) As Column
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Column
             Get
                 Return CType(_grid.Columns(index).Tag, Column)
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(name As String) As Column
+        Default Public ReadOnly Property Item(ByVal name As String) As Column
             Get
                 Return CType(_grid.Columns(name).Tag, Column)
             End Get
@@ -459,7 +459,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public Sub Move(oldIndex As Integer, newIndex As Integer)
+        Public Sub Move(ByVal oldIndex As Integer, ByVal newIndex As Integer)
             Dim c = _grid.Columns(oldIndex)
             _grid.Columns.RemoveAt(oldIndex)
             _grid.Columns.Insert(newIndex, c)
@@ -469,7 +469,7 @@ Namespace C1.Win.C1FlexGrid
     Public Class RowCollection
         Private ReadOnly _grid As DataGridView
 
-        Friend Sub New(grid As DataGridView)
+        Friend Sub New(ByVal grid As DataGridView)
             _grid = grid
         End Sub
 
@@ -486,14 +486,14 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return _grid.RowTemplate.Height
             End Get
-            Set(value As Integer)
+            Set(ByVal value As Integer)
                 _grid.RowTemplate.Height = value
             End Set
         End Property
     End Class
 
     Public Class CellStyleCollection
-        Public Function Add(name As String) As CellStyle
+        Public Function Add(ByVal name As String) As CellStyle
             Return New CellStyle()
         End Function
     End Class

@@ -23,7 +23,7 @@ Namespace Microsoft.Office.Interop.Excel
             Get
                 Return shown
             End Get
-            Set(value As Boolean)
+            Set(ByVal value As Boolean)
                 shown = value
                 If value Then
                     For Each wb In Workbooks.Items
@@ -45,7 +45,7 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Workbooks
         Friend ReadOnly Items As New List(Of Workbook)
 
-        Public Function Open(Filename As String) As Workbook
+        Public Function Open(ByVal Filename As String) As Workbook
             Dim wb As New Workbook(Filename)
             Items.Add(wb)
             Return wb
@@ -58,7 +58,7 @@ Namespace Microsoft.Office.Interop.Excel
         ' Changed copies of cell styles, by original style index and change, so cells share them.
         Private ReadOnly styles As New Dictionary(Of String, ICellStyle)
 
-        Friend Sub New(fileName As String)
+        Friend Sub New(ByVal fileName As String)
             FullName = fileName
             Using fs = File.OpenRead(fileName)
                 Hssf = New HSSFWorkbook(fs)
@@ -75,13 +75,13 @@ Namespace Microsoft.Office.Interop.Excel
             WriteTo(FullName)
         End Sub
 
-        Friend Sub WriteTo(fileName As String)
+        Friend Sub WriteTo(ByVal fileName As String)
             Using fs = File.Create(fileName)
                 Hssf.Write(fs)
             End Using
         End Sub
 
-        Friend Function StyleWith(baseStyle As ICellStyle, key As String, change As Action(Of ICellStyle)) As ICellStyle
+        Friend Function StyleWith(ByVal baseStyle As ICellStyle, ByVal key As String, ByVal change As Action(Of ICellStyle)) As ICellStyle
             Dim k = baseStyle.Index & "|" & key
             Dim s As ICellStyle = Nothing
             If Not styles.TryGetValue(k, s) Then
@@ -94,7 +94,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         ' Gives the style its own copy of its font, to be changed.
-        Friend Function NewFont(s As ICellStyle) As IFont
+        Friend Function NewFont(ByVal s As ICellStyle) As IFont
             Dim old = s.GetFont(Hssf), f = Hssf.CreateFont()
             f.FontName = old.FontName : f.FontHeight = old.FontHeight : f.IsBold = old.IsBold
             f.IsItalic = old.IsItalic : f.Color = old.Color : f.Underline = old.Underline
@@ -107,11 +107,11 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Sheets
         Private ReadOnly wb As Workbook
 
-        Friend Sub New(wb As Workbook)
+        Friend Sub New(ByVal wb As Workbook)
             Me.wb = wb
         End Sub
 
-        Default Public ReadOnly Property Item(Index As Integer) As Worksheet
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As Worksheet
             Get
                 Return New Worksheet(wb, Index - 1)
             End Get
@@ -123,26 +123,26 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Sheet As ISheet
         Private ReadOnly index As Integer
 
-        Friend Sub New(book As Workbook, index As Integer)
+        Friend Sub New(ByVal book As Workbook, ByVal index As Integer)
             Me.Book = book
             Me.index = index
             Sheet = book.Hssf.GetSheetAt(index)
         End Sub
 
-        Public ReadOnly Property Cells(RowIndex As Integer, ColumnIndex As Integer) As Range
+        Public ReadOnly Property Cells(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer) As Range
             Get
                 Return New Range(Me, RowIndex - 1, ColumnIndex - 1, RowIndex - 1, ColumnIndex - 1)
             End Get
         End Property
 
-        Public ReadOnly Property Range(Cell1 As Range, Cell2 As Range) As Range
+        Public ReadOnly Property Range(ByVal Cell1 As Range, ByVal Cell2 As Range) As Range
             Get
                 Return New Range(Me, Cell1.Row1, Cell1.Col1, Cell2.Row2, Cell2.Col2)
             End Get
         End Property
 
         ' Rows(5) or Rows("9:11").
-        Public ReadOnly Property Rows(RowIndex As Object) As Range
+        Public ReadOnly Property Rows(ByVal RowIndex As Object) As Range
             Get
                 Dim parts = CStr(RowIndex).Split(":"c)
                 Return New Range(Me, CInt(parts(0)) - 1, 0, CInt(parts(parts.Length - 1)) - 1, 255)
@@ -160,13 +160,13 @@ Namespace Microsoft.Office.Interop.Excel
         ' 0-based, inclusive.
         Friend ReadOnly Row1, Col1, Row2, Col2 As Integer
 
-        Friend Sub New(ws As Worksheet, row1 As Integer, col1 As Integer, row2 As Integer, col2 As Integer)
+        Friend Sub New(ByVal ws As Worksheet, ByVal row1 As Integer, ByVal col1 As Integer, ByVal row2 As Integer, ByVal col2 As Integer)
             Me.ws = ws
             Me.Row1 = row1 : Me.Col1 = col1 : Me.Row2 = row2 : Me.Col2 = col2
         End Sub
 
         Public WriteOnly Property Value As Object
-            Set(v As Object)
+            Set(ByVal v As Object)
                 For Each c In EachCell()
                     If v Is Nothing OrElse IsDBNull(v) Then
                         c.SetBlank()
@@ -184,13 +184,13 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public WriteOnly Property NumberFormat As Object
-            Set(v As Object)
+            Set(ByVal v As Object)
                 Restyle("fmt=" & CStr(v), Sub(s) s.DataFormat = ws.Book.Hssf.CreateDataFormat().GetFormat(CStr(v)))
             End Set
         End Property
 
         Public WriteOnly Property HorizontalAlignment As Object
-            Set(v As Object)
+            Set(ByVal v As Object)
                 Dim a As NPOI.SS.UserModel.HorizontalAlignment
                 Select Case CType(v, XlHAlign)
                     Case XlHAlign.xlHAlignLeft : a = NPOI.SS.UserModel.HorizontalAlignment.Left
@@ -257,7 +257,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         ' Gives every cell a copy of its style changed by change (copies shared through the workbook).
-        Friend Sub Restyle(key As String, change As Action(Of ICellStyle))
+        Friend Sub Restyle(ByVal key As String, ByVal change As Action(Of ICellStyle))
             For Each c In EachCell()
                 c.CellStyle = ws.Book.StyleWith(c.CellStyle, key, change)
             Next
@@ -273,18 +273,18 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Font
         Private ReadOnly range As Range
 
-        Friend Sub New(range As Range)
+        Friend Sub New(ByVal range As Range)
             Me.range = range
         End Sub
 
         Public WriteOnly Property Size As Object
-            Set(v As Object)
+            Set(ByVal v As Object)
                 range.Restyle("size=" & CStr(v), Sub(s) range.Book.NewFont(s).FontHeightInPoints = CDbl(v))
             End Set
         End Property
 
         Public WriteOnly Property Bold As Object
-            Set(v As Object)
+            Set(ByVal v As Object)
                 range.Restyle("bold=" & CStr(CBool(v)), Sub(s) range.Book.NewFont(s).IsBold = CBool(v))
             End Set
         End Property

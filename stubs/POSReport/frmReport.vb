@@ -7,7 +7,7 @@ Namespace POSReport
         Inherits Form
 
         ' conn and lang serve the real renderer (design and captions); the data is all in ds.
-        Public Sub New(ds As DataSet, reportName As String, conn As sys_ConData.sys_ConData, lang As String)
+        Public Sub New(ByVal ds As DataSet, ByVal reportName As String, ByVal conn As sys_ConData.sys_ConData, ByVal lang As String)
             Text = reportName
             Size = New Size(700, 600)
             Dim lines As New System.Text.StringBuilder()
