@@ -81,6 +81,34 @@ INSERT INTO sys_NgonNgu VALUES
  ('S05F_PhieuChiTien', 'txtID2', 'e', 'Voucher no.'),
  ('S05F_PhieuChiTien', 'cboMaKH', 'e', 'Supplier');
 
+-- English captions of the other controls: rows shared by the three lists (BK), the three filter
+-- dialogs (DKL) and both vouchers (P), then those of one screen.
+CREATE TEMPORARY TABLE tmpCaption (Screen VARCHAR(5), ControlName VARCHAR(100), Caption VARCHAR(250));
+INSERT INTO tmpCaption VALUES
+ ('BK', 'Label2', 'Double-click a row or press F2 to edit the voucher'), ('BK', 'btnF2', 'Edit'), ('BK', 'btnF3', 'New'),
+ ('BK', 'btnF6', 'Find'), ('BK', 'btnF9', 'Print'), ('BK', 'txtID2', 'Voucher no.'), ('BK', 'btnESC', 'Exit'),
+ ('DKL', 'btnNhan', 'OK'), ('DKL', 'btnBoQua', 'Cancel'), ('DKL', 'dtpTuNgay', 'From date'), ('DKL', 'dtpDenNgay', 'To date'),
+ ('DKL', 'txtID2', 'Voucher no.'), ('DKL', 'cboLoaiPhieu', 'Voucher type'), ('DKL', 'cboHinhThuc', 'Method'),
+ ('DKL', 'cboMaNV', 'Prepared by'),
+ ('P', 'cboHinhThuc', 'Method'), ('P', 'dtpNgayHT', 'Posted'), ('P', 'dtpNgayLap', 'Date'), ('P', 'cboMaNV', 'Prepared by'),
+ ('P', 'chkKhoaSo', 'Lock voucher'), ('P', 'txtNguoiNop', 'Paid by'), ('P', 'txtLyDo', 'Reason'), ('P', 'txtDiaChi', 'Address'),
+ ('P', 'txtDienThoai', 'Phone'), ('P', 'cboThueSuat', 'Tax rate'), ('P', 'txtTongTien', 'Amount'), ('P', 'txtTienThue', 'Tax'),
+ ('P', 'txtTongThanhToan', 'Total'), ('P', 'LinkLabel1', 'Refresh data'), ('P', 'btnChonTatCaHoaDon', 'Get all invoices'),
+ ('P', 'txtTienPhanBo', 'To allocate'), ('P', 'btnPhanBoTien', 'Allocate'), ('P', 'btnESC', 'Exit');
+INSERT INTO sys_NgonNgu SELECT f.FormName, c.ControlName, 'e', c.Caption FROM tmpCaption c JOIN (
+ SELECT 'S05F_BK_PhieuThuTien' FormName, 'BK' Screen UNION ALL SELECT 'S05F_BK_PhieuChiTien', 'BK'
+ UNION ALL SELECT 'S05F_BK_CTTien', 'BK' UNION ALL SELECT 'S05F_DKL_PhieuThuTien', 'DKL'
+ UNION ALL SELECT 'S05F_DKL_PhieuChiTien', 'DKL' UNION ALL SELECT 'S05F_DKL_CTTien', 'DKL'
+ UNION ALL SELECT 'S05F_PhieuThuTien', 'P' UNION ALL SELECT 'S05F_PhieuChiTien', 'P') f ON f.Screen = c.Screen;
+DROP TEMPORARY TABLE tmpCaption;
+INSERT INTO sys_NgonNgu VALUES
+ ('S05F_DKL_PhieuThuTien', 'S05F_DKL_PhieuThuTien', 'e', 'RECEIPT FILTER'),
+ ('S05F_DKL_PhieuThuTien', 'cboMaKH', 'e', 'Customer'),
+ ('S05F_DKL_PhieuChiTien', 'S05F_DKL_PhieuChiTien', 'e', 'PAYMENT FILTER'),
+ ('S05F_DKL_PhieuChiTien', 'cboMaKH', 'e', 'Supplier'),
+ ('S05F_DKL_CTTien', 'S05F_DKL_CTTien', 'e', 'CASH DOCUMENT FILTER'),
+ ('S05F_DKL_CTTien', 'cboMaKH', 'e', 'Customer');
+
 -- Grid layouts: the line grids of both vouchers and the three lists, in Vietnamese and English.
 CREATE TEMPORARY TABLE tmpGrid (Grid VARCHAR(10), ColName VARCHAR(100), CapV VARCHAR(200), CapE VARCHAR(200), Width INT, ColOrder INT);
 INSERT INTO tmpGrid VALUES

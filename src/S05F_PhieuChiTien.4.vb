@@ -327,6 +327,9 @@ Partial Public Class S05F_PhieuChiTien
                     gKH.Visible = True
                 End If
                 panThue.Visible = gTM.Visible
+                btnChonTatCaHoaDon.Visible = cboLoaiPhieu.aaValueCode.ToString.ToUpper = "CCN"
+                txtTienPhanBo.Visible = btnChonTatCaHoaDon.Visible
+                btnPhanBoTien.Visible = btnChonTatCaHoaDon.Visible
             End If
             gTM.Redraw = False
             gCN.Redraw = False

@@ -313,6 +313,9 @@ Partial Public Class S05F_PhieuThuTien
                     gKH.Visible = True
                 End If
                 panThue.Visible = gTM.Visible
+                btnChonTatCaHoaDon.Visible = cboLoaiPhieu.aaValueCode.ToString.ToUpper = "TCN"
+                txtTienPhanBo.Visible = btnChonTatCaHoaDon.Visible
+                btnPhanBoTien.Visible = btnChonTatCaHoaDon.Visible
             End If
             gTM.Redraw = False
             gCN.Redraw = False

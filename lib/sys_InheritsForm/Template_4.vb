@@ -1,14 +1,15 @@
 Namespace sys_InheritsForm
     ''' <summary>
     ''' Base form of the ERP's screens (784 x 562): small help (F1) and keep-grid-layout (F11) buttons at
-    ''' the top right and the exit (Esc) button at the bottom right; the filter dialogs move or hide them.
+    ''' the top right and the exit (Esc) button at the bottom right, anchored to those corners; the filter
+    ''' dialogs move or hide them.
     ''' </summary>
     Public Class Template_4
         Inherits Form
 
-        Protected WithEvents btnF1 As Button = NewButton("?", New Rectangle(759, -1, 22, 22))
-        Protected WithEvents btnF11 As Button = NewButton("F11", New Rectangle(737, -1, 22, 22))
-        Protected WithEvents btnESC As Button = NewButton("Thoát", New Rectangle(715, 532, 65, 25))
+        Protected WithEvents btnF1 As Button = NewButton("btnF1", "?", New Rectangle(759, -1, 22, 22), AnchorStyles.Top Or AnchorStyles.Right)
+        Protected WithEvents btnF11 As Button = NewButton("btnF11", "F11", New Rectangle(737, -1, 22, 22), AnchorStyles.Top Or AnchorStyles.Right)
+        Protected WithEvents btnESC As Button = NewButton("btnESC", "Thoát", New Rectangle(715, 532, 65, 25), AnchorStyles.Bottom Or AnchorStyles.Right)
 
         ''' <summary>
         ''' The screens keep the pixel layout they were designed in. Their designers ask for scaling by
@@ -30,8 +31,8 @@ Namespace sys_InheritsForm
             Controls.AddRange({btnF1, btnF11, btnESC})
         End Sub
 
-        Private Shared Function NewButton(ByVal text As String, ByVal bounds As Rectangle) As Button
-            Return New Button With {.Text = text, .Bounds = bounds, .UseVisualStyleBackColor = True,
+        Private Shared Function NewButton(ByVal name As String, ByVal text As String, ByVal bounds As Rectangle, ByVal anchor As AnchorStyles) As Button
+            Return New Button With {.Name = name, .Text = text, .Bounds = bounds, .Anchor = anchor, .UseVisualStyleBackColor = True,
                 .Font = New Font("Microsoft Sans Serif", If(bounds.Width < 30, 6.75F, 8.25F))}
         End Function
 

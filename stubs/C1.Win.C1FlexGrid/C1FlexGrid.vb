@@ -228,7 +228,12 @@ Namespace C1.Win.C1FlexGrid
             Return True
         End Function
 
+        ''' <summary>Styles a cell; row 0 is the fixed header row, whose cells are the column headers.</summary>
         Public Sub SetCellStyle(ByVal row As Integer, ByVal col As Integer, ByVal style As CellStyle)
+            If row < Rows.Fixed Then
+                Columns(col).HeaderCell.Style = style
+                Return
+            End If
             Dim r = MyBase.Rows(row - 1)
             r.Cells(col).Style = style
             ' Mono draws no text that is taller than the cell: the row grows to the style's font.

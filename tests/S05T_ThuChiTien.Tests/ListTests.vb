@@ -39,6 +39,17 @@ Public Class ListTests
         Return Enumerable.Range(1, g.Rows.Count - 1).Select(Function(r) CStr(g(r, "ID2")) & " " & CDec(g(r, "TongThanhToan")).ToString("0")).ToArray()
     End Function
 
+    ''' <summary>Types a voucher number in the box below the list and leaves it.</summary>
+    Private Shared Sub FilterNumber(ByVal list As S05F_BK_PhieuThuTien, ByVal number As String)
+        list.txtID2.aaText = number
+        Modal(Sub() GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.txtID2, {EventArgs.Empty}))
+    End Sub
+
+    ''' <summary>Whether a voucher shows "Lấy tất cả hóa đơn", the amount to allocate and "Phân bổ tiền".</summary>
+    Private Shared Function Allocation(ByVal voucher As Form) As Boolean()
+        Return {"btnChonTatCaHoaDon", "txtTienPhanBo", "btnPhanBoTien"}.Select(Function(n) Field(Of Control)(voucher, n).Visible).ToArray()
+    End Function
+
     Private Shared Function OpenVoucher(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().Single()
     End Function
@@ -52,13 +63,17 @@ Public Class ListTests
         Assert.Contains("PT0002 1100000", shownRows)
         Assert.All(shownRows.Take(shownRows.Length - 1), Sub(r) Assert.StartsWith("PT", r))
         Assert.Equal("TỔNG CỘNG: " & shownRows.Take(shownRows.Length - 1).Sum(Function(r) CDec(r.Split(" "c)(1))), shownRows.Last())
-        list.txtID2.aaText = "PT0002"
-        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.txtID2, {EventArgs.Empty})
+        FilterNumber(list, "PT9999")                                     ' no match: no rows, no message
+        Assert.Equal({1, 0}, {list.g.Rows.Count, Messages.Count})
+        FilterNumber(list, "")
+        Assert.Equal(shownRows, Rows(list.g))
+        FilterNumber(list, "PT0002")
         Assert.Equal({"PT0002 1100000"}, Rows(list.g))
         list.g.Row = 1
         Press(list, Keys.F2)
         Dim voucher As S05F_PhieuThuTien = OpenVoucher(Of S05F_PhieuThuTien)()
         Assert.Equal({"PT0002", "CP01"}, {voucher.txtID2.aaText, CStr(voucher.gTM(1, "MaPhi"))})
+        Assert.Equal({False, False, False}, Allocation(voucher))        ' a TTK receipt allocates nothing
         voucher.Close()
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.g, {EventArgs.Empty})
         Assert.Equal("PT0002", OpenVoucher(Of S05F_PhieuThuTien)().txtID2.aaText)
@@ -124,6 +139,8 @@ Public Class ListTests
             Dim opened As Form = Application.OpenForms.Cast(Of Form)().Last()
             Assert.Equal(If(CStr(list.g(r, "ThuChi")) = "Chi", "S05F_PhieuChiTien", "S05F_PhieuThuTien"), opened.Name)
             Assert.Equal(CStr(list.g(r, "ID2")), Field(Of sg_Controls.sg_TextBox)(opened, "txtID2").aaText)
+            Dim onInvoices As Boolean = CStr(list.g(r, "ID2")) = "BN0001"    ' CCN; BC0001 is TKH
+            Assert.Equal({onInvoices, onInvoices, onInvoices}, Allocation(opened))
             opened.Close()
         Next
         Press(list, Keys.F6)

@@ -174,6 +174,7 @@ Public Class VoucherTests
         Dim f As S05F_PhieuChiTien = Show(New S05F_PhieuChiTien("CT000001", "TM", o, New sg_Sercurity.sg_Sercurity("admin", "v"), "v", "admin"))
         Assert.Equal({"PC0001", "CTK", "NCC02", "300000"}, {f.txtID2.aaText, f.cboLoaiPhieu.aaValueCode, f.cboMaKH.aaValueCode, f.txtTongThanhToan.aaText})
         Assert.True(f.gTM.Visible)
+        Assert.False(f.btnChonTatCaHoaDon.Visible OrElse f.txtTienPhanBo.Visible OrElse f.btnPhanBoTien.Visible)
         Assert.Equal({"CP03", "Tiền điện nước"}, {f.gTM(1, "MaPhi"), f.gTM(1, "TenPhi")})
         Assert.False(f.btnF4.Enabled)
         Press(f, Keys.F2)
