@@ -34,6 +34,7 @@ Public Class S05F_BK_CTTien
                 Exit Sub
             End If
         Catch ex As Exception
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
             Me.Close()
         End Try
     End Sub
@@ -238,9 +239,17 @@ Public Class S05F_BK_CTTien
     Private Sub txtMaPhieu_aaTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
-            ' Single quotes are doubled to keep the filter expression valid: typing a'b gives ID2
-            ' like '%a''b%'.
-            dtFind.DefaultView.RowFilter = "ID2 like '%" & Replace(Me.txtID2.aaText, "'", "''") & "%'"
+            ' Single quotes are doubled and the pattern characters *, %, [ and ] bracketed to keep the
+            ' filter expression valid: typing a'b gives ID2 like '%a''b%'. The totals row (no ID1)
+            ' stays last and sums the rows kept.
+            Dim strFilter As String = "ID2 like '%" & System.Text.RegularExpressions.Regex.Replace(Me.txtID2.aaText, "[*%\[\]]", "[$0]").Replace("'", "''") & "%'"
+            dtFind.DefaultView.RowFilter = strFilter & " or ID1 is null"
+            If dtFind.Rows.Count > 0 Then
+                Dim dtShown As DataTable = New DataView(dtFind, "ID1 is not null and (" & strFilter & ")", "", DataViewRowState.CurrentRows).ToTable()
+                For Each col As String In New String() {"TongThanhToan", "TienThue", "TongTien"}
+                    dtFind.Rows(dtFind.Rows.Count - 1)(col) = sys_Utility.Sum_Col(dtShown, col)
+                Next
+            End If
 
             FormatGrid()
             g.Redraw = True

@@ -26,6 +26,7 @@ Public Class S05F_BK_PhieuChiTien
             FormatDate = objDanhMuc.GetThamSoHeThong("FormatDate")
             FormatNumExcel = objDanhMuc.GetThamSoHeThong("FormatNumExcel")
         Catch ex As Exception
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
             Me.Close()
         End Try
     End Sub
@@ -288,8 +289,15 @@ Public Class S05F_BK_PhieuChiTien
         Try
             g.Redraw = False
             ' The filter is applied on Validated, when focus leaves the box, not on each
-            ' keystroke.
-            dtFind.DefaultView.RowFilter = "ID2 like '%" & EscapeLikeValue(txtID2.aaText) & "%'"
+            ' keystroke. The totals row (no ID1) stays last and sums the rows kept.
+            Dim strFilter As String = "ID2 like '%" & EscapeLikeValue(txtID2.aaText) & "%'"
+            dtFind.DefaultView.RowFilter = strFilter & " or ID1 is null"
+            If dtFind.Rows.Count > 0 Then
+                Dim dtShown As DataTable = New DataView(dtFind, "ID1 is not null and (" & strFilter & ")", "", DataViewRowState.CurrentRows).ToTable()
+                For Each col As String In New String() {"TongThanhToan", "TienThue", "TongTien"}
+                    dtFind.Rows(dtFind.Rows.Count - 1)(col) = sys_Utility.sys_Utility.Sum_Col(dtShown, col)
+                Next
+            End If
             FormatGrid()
             g.Redraw = True
         Catch ex As Exception

@@ -52,6 +52,7 @@ Public Class S05F_BK_PhieuThuTien
             FormatNumExcel = objDanhMuc.GetThamSoHeThong("FormatNumExcel")
 
         Catch ex As Exception
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
             Me.Close()
         End Try
     End Sub
@@ -277,8 +278,7 @@ Public Class S05F_BK_PhieuThuTien
                 End If
             Next
 
-            ' This styles the grid's last row as the totals row. That only holds while the totals
-            ' row is last and visible.
+            ' This styles the grid's last row, which is the totals row.
             If dtFind.Rows.Count > 0 Then
 
                 Dim style As CellStyle = g.Styles.Add("st")
@@ -315,10 +315,17 @@ Public Class S05F_BK_PhieuThuTien
     Private Sub txtMaPhieu_aaTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
-            ' Single quotes are doubled so a typed apostrophe cannot break the RowFilter
-            ' expression. The filter also applies to the totals row, because its ID2 holds the
-            ' label text.
-            dtFind.DefaultView.RowFilter = "ID2 like '%" & Replace(txtID2.aaText, "'", "''") & "%'"
+            ' Single quotes are doubled and the pattern characters *, %, [ and ] bracketed, so typed
+            ' text cannot break the RowFilter expression. The totals row (no ID1) stays last and sums
+            ' the rows kept.
+            Dim strFilter As String = "ID2 like '%" & System.Text.RegularExpressions.Regex.Replace(txtID2.aaText, "[*%\[\]]", "[$0]").Replace("'", "''") & "%'"
+            dtFind.DefaultView.RowFilter = strFilter & " or ID1 is null"
+            If dtFind.Rows.Count > 0 Then
+                Dim dtShown As DataTable = New DataView(dtFind, "ID1 is not null and (" & strFilter & ")", "", DataViewRowState.CurrentRows).ToTable()
+                For Each col As String In New String() {"TongThanhToan", "TienThue", "TongTien"}
+                    dtFind.Rows(dtFind.Rows.Count - 1)(col) = Sum_Col(dtShown, col)
+                Next
+            End If
             Call FormatGrid()
             g.Redraw = True
         Catch ex As Exception

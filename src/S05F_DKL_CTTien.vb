@@ -75,8 +75,9 @@ Public Class S05F_DKL_CTTien
             Call LoadData()
             sec.aaSet_Control(Me, lg)
         Catch ex As Exception
-            ' The closing event still fires here, with find still holding its constructor value.
-            Me.Close()
+            ' The error is shown, then the dialog closes as a cancel, so no search runs.
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
+            btnBoQua_Click(Nothing, Nothing)
         End Try
     End Sub
 

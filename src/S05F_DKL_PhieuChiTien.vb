@@ -71,8 +71,9 @@ Public Class S05F_DKL_PhieuChiTien
             LoadData()
             sec.aaSet_Control(Me, lg)
         Catch ex As Exception
-            ' Closing here still raises aaEventFinding with the current find value.
-            Me.Close()
+            ' The error is shown, then the dialog closes as a cancel, so no search runs.
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
+            btnBoQua_Click(Nothing, Nothing)
         End Try
 
     End Sub

@@ -67,8 +67,9 @@ Public Class S05F_DKL_PhieuThuTien
             LoadData()
             sec.aaSet_Control(Me, lg)
         Catch ex As Exception
-            ' Any load error closes the form without a message.
-            Me.Close()
+            ' Any load error is shown, then the form closes as a cancel, so no search runs.
+            MsgBox("Lỗi: " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Thong Bao")
+            btnBoQua_Click(Nothing, Nothing)
         End Try
     End Sub
     '------------------------------------------

@@ -335,8 +335,8 @@ Partial Public Class S05F_PhieuChiTien
             mess &= "Ngày HT không được để trống." & vbCrLf
             If Focus_Num = 0 Then Focus_Num = 6
         End If
-        ' Rows.Count counts every row in the table, whatever the view filter.
-        If dtTM.Rows.Count = 0 And dtCN.Rows.Count = 0 And dtKH.Rows.Count = 0 Then
+        ' The views count only live rows, so deleted lines are not details.
+        If dtTM.DefaultView.Count = 0 And dtCN.DefaultView.Count = 0 And dtKH.DefaultView.Count = 0 Then
             mess &= "Chưa nhập chi tiết thu." & vbCrLf
         End If
 

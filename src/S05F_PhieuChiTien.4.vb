@@ -70,13 +70,16 @@ Partial Public Class S05F_PhieuChiTien
         dtpNgayHT.aaValue = Date.Now
     End Sub
     ''' <summary>
-    ''' Clears the rows of all three grids, because each voucher type uses a different grid and
-    ''' lines from the old type must not remain.
+    ''' Clears the rows of all three grids and their totals, because each voucher type uses a
+    ''' different grid and lines from the old type must not remain.
     ''' </summary>
     Public Sub Changed_LoaiPhieu()
         dtCN.Rows.Clear()
         dtTM.Rows.Clear()
         dtKH.Rows.Clear()
+        txtTongTien.aaText = 0
+        txtTienThue.aaText = 0
+        txtTongThanhToan.aaText = 0
         'xoa du lieu tren luoi
         If cboLoaiPhieu.aaValueCode.ToString.ToUpper = "TCN" Or cboLoaiPhieu.aaValueCode.ToString.ToUpper = "CCN" Then
             gCN.Visible = True

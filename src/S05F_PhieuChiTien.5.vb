@@ -56,7 +56,7 @@ Partial Public Class S05F_PhieuChiTien
         Try
             ' If the editor text matches no invoice in the last loaded list, the row is reset to
             ' blanks and zero amounts. Editing then returns to the invoice column.
-            If dtHoaDon.Select("MaPhieu2 = '" + gCN.Editor.Text + "'").Length = 0 Then
+            If dtHoaDon.Select("MaPhieu2 = '" + Replace(gCN.Editor.Text, "'", "''") + "'").Length = 0 Then
                 gCN(gCN.Row, "LoaiCT") = ""
                 gCN.Editor.Text = ""
                 gCN(gCN.Row, "ID1") = txtID1.aaText
@@ -179,8 +179,8 @@ Partial Public Class S05F_PhieuChiTien
                 txtDiaChi.aaText = ""
                 txtDienThoai.aaText = ""
             Else
-                txtDiaChi.aaText = dt.Rows(0)("DiaChi")
-                txtDienThoai.aaText = dt.Rows(0)("DienThoai")
+                txtDiaChi.aaText = dt.Rows(0)("DiaChi").ToString
+                txtDienThoai.aaText = dt.Rows(0)("DienThoai").ToString
             End If
             If gCN.Visible Then
                 Dim i As Integer
@@ -196,6 +196,8 @@ Partial Public Class S05F_PhieuChiTien
                         For j As Integer = i + 1 To dtCN.Rows.Count - 1
                             If dtCN.Rows(j).RowState = DataRowState.Deleted Or dtCN.Rows(j).RowState = DataRowState.Detached Then
                                 i = j
+                            Else
+                                Exit For
                             End If
                         Next
                         If i = dtCN.Rows.Count - 1 Then Exit For
@@ -207,7 +209,8 @@ Partial Public Class S05F_PhieuChiTien
                 FormatGrid()
                 gCN.Redraw = True
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Lỗi:" & ControlChars.CrLf & ex.Message, "Thong Bao", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -304,8 +304,8 @@ Partial Public Class S05F_PhieuThuTien
             strError += "Ngày HT không được để trống." & vbCrLf
             If Index = 0 Then Index = 6
         End If
-        ' At least one of the three detail tables must have rows.
-        If dtTM.Rows.Count = 0 And dtCN.Rows.Count = 0 And dtKH.Rows.Count = 0 Then
+        ' At least one of the three detail tables must have live rows; deleted lines do not count.
+        If dtTM.DefaultView.Count = 0 And dtCN.DefaultView.Count = 0 And dtKH.DefaultView.Count = 0 Then
             strError += "Chưa nhập chi tiết thu." & vbCrLf
         End If
         ' The allocated amount must equal the total only for voucher type TCN, and only when the

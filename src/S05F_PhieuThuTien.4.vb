@@ -70,10 +70,13 @@ Partial Public Class S05F_PhieuThuTien
 
     Public Sub Changed_LoaiPhieu()
         ' All three line tables are emptied first, so changing the voucher type drops any lines
-        ' already entered.
+        ' already entered, and their totals with them.
         dtCN.Rows.Clear()
         dtTM.Rows.Clear()
         dtKH.Rows.Clear()
+        txtTongTien.aaText = 0
+        txtTienThue.aaText = 0
+        txtTongThanhToan.aaText = 0
         ' hide grid theo loai phieu
         If cboLoaiPhieu.aaValueCode.ToString.ToUpper = "TCN" Or cboLoaiPhieu.aaValueCode.ToString.ToUpper = "CCN" Then
             gCN.Visible = True

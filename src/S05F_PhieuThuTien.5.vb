@@ -41,7 +41,7 @@ Partial Public Class S05F_PhieuThuTien
         Try
             ' If the dialog closes without a code that is in the invoice list, the line's invoice
             ' fields are blanked and editing goes back to the code cell.
-            If dtHoaDon.Select("MaPhieu2 = '" & gCN.Editor.Text & "'").Length = 0 Then
+            If dtHoaDon.Select("MaPhieu2 = '" & Replace(gCN.Editor.Text, "'", "''") & "'").Length = 0 Then
                 gCN.Item(gCN.Row, "LoaiCT") = ""
                 gCN.Editor.Text = ""
                 gCN.Item(gCN.Row, "MaHD") = "" ' Chỉ khi Change mã mới for thay đổi các giá trị này
@@ -179,8 +179,8 @@ Partial Public Class S05F_PhieuThuTien
                 txtDiaChi.aaText = ""
                 txtDienThoai.aaText = ""
             Else
-                txtDiaChi.aaText = dt.Rows(0)("DiaChi")
-                txtDienThoai.aaText = dt.Rows(0)("DienThoai")
+                txtDiaChi.aaText = dt.Rows(0)("DiaChi").ToString
+                txtDienThoai.aaText = dt.Rows(0)("DienThoai").ToString
             End If
 
             Dim i, j As Integer
@@ -195,12 +195,15 @@ Partial Public Class S05F_PhieuThuTien
 
                     dtCN.Rows(i).Delete()
                     ' Delete on a row added since the last AcceptChanges removes it from Rows. The
-                    ' index steps back to stay on the row that slid into its place.
+                    ' index steps back to stay on the row that slid into its place, then over the
+                    ' deleted rows that directly follow, up to the next live one.
                     i = i - 1
                     If dtCN.Rows.Count = 0 Then Exit For
                     For j = i + 1 To dtCN.Rows.Count - 1
                         If dtCN.Rows(j).RowState = DataRowState.Deleted Or dtCN.Rows(j).RowState = DataRowState.Detached Then
                             i = j
+                        Else
+                            Exit For
                         End If
                     Next
                     If i = dtCN.Rows.Count - 1 Then Exit For
@@ -212,6 +215,7 @@ Partial Public Class S05F_PhieuThuTien
                 gCN.Redraw = True
             End If
         Catch ex As Exception
+            MessageBox.Show("Lỗi:" & vbCrLf & ex.Message, "Thong Bao", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

@@ -33,12 +33,12 @@ Module S05M_ThuChiTien
             If frm.Name = arr_f(f).Name Then
                 mywindow = True 'cho bien mywindow = true de bao la form nay da load vao danh sach TotalForm
                 For k = 1 To TotalForm
-                    If frm.Name = myForm(f).Name Then
-                        myForm(f).Activate()
-                        Exit Function
+                    If myForm(k) Is arr_f(f) Then
+                        myForm(k).Activate()
+                        Return mywindow
                     End If
                 Next
-                Exit Function 'ket thuc vong for tong quat kiem tra
+                Return mywindow 'ket thuc vong for tong quat kiem tra
             End If
         Next
         ' A new form is stored at the slot equal to the open-form count before it is shown. With 3
@@ -64,12 +64,10 @@ Module S05M_ThuChiTien
     End Function
     Public Function GetEmpID_byUser(ByVal obj As sys_ConData.sys_ConData, ByVal strUser As String, ByVal lg As String) As String
         Dim tbl As New DataTable
-        ' These calls run on the module-level o, not on obj, so o must already exist, for example
-        ' after GetCompanyInfo.
-        o.Add_NewCommand("S00S_GetEmpID_ByUser", sys_ConData.sys_ConData.cmdType.StoredProcedure)
-        o.Add_MyParametersCommand("@UserID", SqlDbType.NVarChar, strUser)
-        o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
-        tbl = o.ExecCommand_ReturnTable(o.Get_NewCommand)
+        obj.Add_NewCommand("S00S_GetEmpID_ByUser", sys_ConData.sys_ConData.cmdType.StoredProcedure)
+        obj.Add_MyParametersCommand("@UserID", SqlDbType.NVarChar, strUser)
+        obj.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
+        tbl = obj.ExecCommand_ReturnTable(obj.Get_NewCommand)
         ' Only exactly one row yields an ID. Zero or several rows return an empty string.
         If tbl.Rows.Count = 1 Then
             Return CStr(tbl.Rows(0)(0))

@@ -25,6 +25,7 @@ Namespace sys_ConData
         Private ReadOnly cn As MySqlConnection
         Private tran As MySqlTransaction
         Private cmd As MySqlCommand
+        Private ReadOnly written As New List(Of DataTable)
 
         ''' <summary>Connects with the connection string "sys_ConData" of the running program's config file.</summary>
         Public Sub New()
@@ -73,11 +74,15 @@ Namespace sys_ConData
         ''' <summary>
         ''' Writes the added, changed and deleted rows of dt through a command builder on the given
         ''' "select * from T"; rows are matched by T's primary key, and columns of dt that T lacks are left out.
+        ''' Inside a transaction the rows keep their changes until the commit, so a retry after a rollback
+        ''' writes them again.
         ''' </summary>
         Public Function UpdateTable(ByVal command As DbCommand, ByVal dt As DataTable) As Integer
             Return Run(command, Function(c)
                                     Using da As New MySqlDataAdapter(c), cb As New MySqlCommandBuilder(da)
                                         cb.ConflictOption = ConflictOption.OverwriteChanges
+                                        da.AcceptChangesDuringUpdate = tran Is Nothing
+                                        If tran IsNot Nothing Then written.Add(dt)
                                         Return da.Update(dt)
                                     End Using
                                 End Function)
@@ -90,6 +95,7 @@ Namespace sys_ConData
 
         Public Sub CommitTransaction()
             tran.Commit()
+            written.ForEach(Sub(t) t.AcceptChanges())
             EndTransaction()
         End Sub
 
@@ -100,6 +106,7 @@ Namespace sys_ConData
 
         Private Sub EndTransaction()
             tran = Nothing
+            written.Clear()
             cn.Close()
         End Sub
 

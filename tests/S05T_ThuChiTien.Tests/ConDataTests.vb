@@ -33,7 +33,7 @@ Public Class ConDataTests
     End Sub
 
     <Fact>
-    Public Sub UpdateTableWritesAddedChangedAndDeletedRows()
+    Public Sub UpdateTableWritesAddedChangedAndDeletedRowsAgainAfterARollback()
         Clear("TEST-UT")
         Insert("TEST-UT", "KH01")
         Insert("TEST-UT", "KH02")
@@ -45,10 +45,13 @@ Public Class ConDataTests
         added("MaKH") = "KH03" : added("TongTien") = 7D : added("ID1") = "TEST-UT" : added("ThuChi") = "Thu" : added("Huy") = 0
         added("TenGhiChu") = "x"
         dt.Rows.Add(added)
-        o.BeginTransaction()
-        o.Add_NewCommand("select * from S05T_ThuChiTien_KH", cmdType.Text)
-        o.UpdateTable(o.Get_NewCommand, dt)
-        o.CommitTransaction()
+        For Each commit As Boolean In {False, True}                ' a save rolled back, then its retry
+            o.BeginTransaction()
+            o.Add_NewCommand("select * from S05T_ThuChiTien_KH", cmdType.Text)
+            o.UpdateTable(o.Get_NewCommand, dt)
+            If commit Then o.CommitTransaction() Else o.RollBackTransaction()
+        Next
+        Assert.Null(dt.GetChanges())
         Dim saved As DataTable = Lines("TEST-UT")
         Assert.Equal({"KH01", "KH03"}, saved.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("MaKH"))).ToArray())
         Assert.Equal({250D, 7D}, saved.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("TongTien"))).ToArray())

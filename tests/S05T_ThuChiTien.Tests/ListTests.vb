@@ -40,9 +40,10 @@ Public Class ListTests
     End Function
 
     ''' <summary>Types a voucher number in the box below the list and leaves it.</summary>
-    Private Shared Sub FilterNumber(ByVal list As S05F_BK_PhieuThuTien, ByVal number As String)
-        list.txtID2.aaText = number
-        Modal(Sub() GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list.txtID2, {EventArgs.Empty}))
+    Private Shared Sub FilterNumber(ByVal list As Form, ByVal number As String)
+        Dim box As sg_Controls.sg_TextBox = Field(Of sg_Controls.sg_TextBox)(list, "txtID2")
+        box.aaText = number
+        Modal(Sub() GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty}))
     End Sub
 
     ''' <summary>Whether a voucher shows "Lấy tất cả hóa đơn", the amount to allocate and "Phân bổ tiền".</summary>
@@ -63,12 +64,13 @@ Public Class ListTests
         Assert.Contains("PT0002 1100000", shownRows)
         Assert.All(shownRows.Take(shownRows.Length - 1), Sub(r) Assert.StartsWith("PT", r))
         Assert.Equal("TỔNG CỘNG: " & shownRows.Take(shownRows.Length - 1).Sum(Function(r) CDec(r.Split(" "c)(1))), shownRows.Last())
-        FilterNumber(list, "PT9999")                                     ' no match: no rows, no message
-        Assert.Equal({1, 0}, {list.g.Rows.Count, Messages.Count})
+        FilterNumber(list, "PT[9")                                       ' no match: the totals row alone, at 0
+        Assert.Equal({"TỔNG CỘNG: 0"}, Rows(list.g))
         FilterNumber(list, "")
         Assert.Equal(shownRows, Rows(list.g))
         FilterNumber(list, "PT0002")
-        Assert.Equal({"PT0002 1100000"}, Rows(list.g))
+        Assert.Equal({"PT0002 1100000", "TỔNG CỘNG: 1100000"}, Rows(list.g))
+        Assert.Empty(Messages)
         list.g.Row = 1
         Press(list, Keys.F2)
         Dim voucher As S05F_PhieuThuTien = OpenVoucher(Of S05F_PhieuThuTien)()
@@ -86,6 +88,44 @@ Public Class ListTests
         Wait()
         Assert.Contains(Rows(list.g), Function(r) r.StartsWith("PT0001 "))
         Assert.DoesNotContain("PT0002 1100000", Rows(list.g))
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub NumberFilterTotalsTheRowsItKeeps(ByVal payments As Boolean)
+        Dim list As Form = Nothing
+        Modal(Sub() list = If(payments, CType(New S05F_BK_PhieuChiTien("TM", o, sec, "v", "admin"), Form), New S05F_BK_CTTien(o, sec, "v", "admin")), Filter("", ""))
+        Shown(list)
+        Dim g As sg_Controls.sg_Grid = Field(Of sg_Controls.sg_Grid)(list, "g")
+        Dim first As String = Rows(g)(0)
+        FilterNumber(list, first.Split(" "c)(0))
+        Assert.Equal({first, "TỔNG CỘNG: " & first.Split(" "c)(1)}, Rows(g))
+        FilterNumber(list, "[")
+        Assert.Equal({"TỔNG CỘNG: 0"}, Rows(g))
+        Assert.Empty(Messages)
+    End Sub
+
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    <InlineData(2)>
+    Public Sub FilterDialogThatCannotLoadSaysSoAndCancels(ByVal dialog As Integer)
+        Dim d As Form = {Function() CType(New S05F_DKL_PhieuThuTien("TM", Nothing, sec, "v"), Form),
+                         Function() New S05F_DKL_PhieuChiTien("TM", Nothing, sec, "v"), Function() New S05F_DKL_CTTien(Nothing, sec, "v")}(dialog)()
+        Modal(AddressOf d.Show, Answer(DialogResult.OK))
+        Assert.StartsWith("Lỗi", Assert.Single(Messages))
+        Assert.Equal(1, Field(Of Integer)(d, "find"))                     ' the list takes it as a cancel
+    End Sub
+
+    <Fact>
+    Public Sub FormAlreadyOpenIsNotOpenedAgain()
+        Dim others As Form() = Enumerable.Range(0, 6).Select(Function(i) Shown(New Form With {.Name = "P" & i})).ToArray()
+        Dim opened As New Form With {.Name = "A"}, again As New Form With {.Name = "A"}
+        Assert.False(CheckFormIsLoad(opened))
+        others(0).Close()                                                ' the open forms move up one place
+        Assert.True(CheckFormIsLoad(again))
+        Assert.False(again.Visible)
     End Sub
 
     <Fact>

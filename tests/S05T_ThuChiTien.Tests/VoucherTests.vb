@@ -108,6 +108,49 @@ Public Class VoucherTests
         Assert.Equal({"HD0001", "1000000,00"}, {line("MaHD2"), line("TienTT").ToString})
     End Sub
 
+    <Theory>
+    <InlineData("Thu", "TCN")>
+    <InlineData("Chi", "CCN")>
+    Public Sub NewCustomerDropsEveryLiveInvoiceLine(ByVal thuChi As String, ByVal loai As String)
+        Dim id1 As String = "TEST-" & thuChi                    ' saved on three invoices, dated outside the lists
+        For Each text As String In {"delete from S05T_ThuChiTien where ID1 = @ID1", "delete from S05T_ThuChiTien_CN where ID1 = @ID1",
+                         "insert into S05T_ThuChiTien (ID1, ID2, ThuChi, LoaiPhieu, HinhThuc, NgayLap, NgayHT, MaKH, TongTien, TienThue, TongThanhToan) values (@ID1, @ID1, @ThuChi, @Loai, 'TM', '2000-01-01', '2000-01-01', 'KH01', 3, 0, 3)",
+                         "insert into S05T_ThuChiTien_CN (MaHD2, MaHD, TienTT, ID1, ThuChi) values ('X1', 'X1', 1, @ID1, @ThuChi), ('X2', 'X2', 1, @ID1, @ThuChi), ('X3', 'X3', 1, @ID1, @ThuChi)",
+                         "insert ignore into S00T_DoiTuong (MaDT, TenDT) values ('KH09', 'Khách chưa có địa chỉ')"}
+            o.Add_NewCommand(text, cmdType.Text)
+            o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, id1)
+            o.Add_MyParametersCommand("@ThuChi", SqlDbType.NVarChar, thuChi)
+            o.Add_MyParametersCommand("@Loai", SqlDbType.NVarChar, loai)
+            o.ExecCommand_NoReturn(o.Get_NewCommand)
+        Next
+        Dim sec As New sg_Sercurity.sg_Sercurity("admin", "v")
+        Dim f As Form = Show(If(thuChi = "Thu", CType(New S05F_PhieuThuTien(id1, "TM", o, sec, "v", "admin"), Form), New S05F_PhieuChiTien(id1, "TM", o, sec, "v", "admin")))
+        Press(f, Keys.F2)
+        Dim gCN As sg_Controls.sg_Grid = Field(Of sg_Controls.sg_Grid)(f, "gCN")
+        gCN.Row = 3
+        Press(gCN, Keys.Delete)                                  ' the last line goes first
+        Modal(Sub() Pick(Field(Of sg_Controls.sg_ComboTwoCol)(f, "cboMaKH"), "KH09"))
+        Assert.Empty(Messages)
+        Assert.Equal({"", "0"}, {Field(Of sg_Controls.sg_TextBox)(f, "txtDiaChi").aaText, Field(Of DataTable)(f, "dtCN").Select().Length.ToString})
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub ChangingTheTypeDropsTheLinesWithTheirTotals(ByVal receipt As Boolean)
+        Dim f As Form = If(receipt, CType(Thu("TM"), Form), Chi("TM"))
+        Dim gTM As sg_Controls.sg_Grid = Field(Of sg_Controls.sg_Grid)(f, "gTM")
+        Dim totals = Function() {"txtTongTien", "txtTienThue", "txtTongThanhToan"}.Select(Function(n) Field(Of sg_Controls.sg_TextBox)(f, n).aaText).ToArray()
+        Pick(Field(Of sg_Controls.sg_ComboTwoCol)(f, "cboLoaiPhieu"), If(receipt, "TTK", "CTK"))
+        Lookup(gTM, 1, "MaPhi", "CP02")
+        Type(gTM, 1, "TongTien", "1000000")
+        Press(gTM, Keys.Enter)
+        Pick(Field(Of sg_Controls.sg_ComboTwoCol)(f, "cboThueSuat"), "T10")
+        Assert.Equal({"1000000", "100000", "1100000"}, totals())
+        Pick(Field(Of sg_Controls.sg_ComboTwoCol)(f, "cboLoaiPhieu"), If(receipt, "TKH", "CKH"))
+        Assert.Equal({"0", "0", "0"}, totals())
+    End Sub
+
     <Fact>
     Public Sub BankPaymentWithCustomerLinesTakesAHandNumber()
         Dim f As S05F_PhieuChiTien = Chi("NH")
@@ -263,6 +306,8 @@ Public Class VoucherTests
 
     <Fact>
     Public Sub UserSeesTheirEmployeeAndDeniedButtonsStayDisabled()
+        S05M_ThuChiTien.o = Nothing                             ' asked before any voucher set the module's own
+        Assert.Equal("NV02", GetEmpID_byUser(o, "ketoan", "v"))
         Dim f As S05F_PhieuThuTien = Thu("TM", "ketoan")
         Assert.Equal({"NV02", "Lê Văn Hùng"}, {f.cboMaNV.aaValueCode, f.cboMaNV.aaValueName})
         Dim seen As S05F_PhieuThuTien = Show(New S05F_PhieuThuTien("TT000002", "TM", o, New sg_Sercurity.sg_Sercurity("ketoan", "v"), "v", "ketoan"))
