@@ -308,7 +308,7 @@ Public Class S05F_BK_PhieuChiTien
     ''' Escapes text for a DataView LIKE pattern: a quote is doubled and *, %, [ and ] are wrapped
     ''' in brackets, so "a%b" becomes "a[%]b". Nothing is treated as an empty string.
     ''' </summary>
-    Private Function EscapeLikeValue(ByVal value As String) As String
+    Friend Shared Function EscapeLikeValue(ByVal value As String) As String
         Dim sb As New System.Text.StringBuilder()
         For Each ch As Char In If(value, "")
             Select Case ch

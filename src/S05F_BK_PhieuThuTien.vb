@@ -315,10 +315,9 @@ Public Class S05F_BK_PhieuThuTien
     Private Sub txtMaPhieu_aaTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
-            ' Single quotes are doubled and the pattern characters *, %, [ and ] bracketed, so typed
-            ' text cannot break the RowFilter expression. The totals row (no ID1) stays last and sums
-            ' the rows kept.
-            Dim strFilter As String = "ID2 like '%" & System.Text.RegularExpressions.Regex.Replace(txtID2.aaText, "[*%\[\]]", "[$0]").Replace("'", "''") & "%'"
+            ' The typed text is escaped as in the payment list, so it cannot break the RowFilter
+            ' expression. The totals row (no ID1) stays last and sums the rows kept.
+            Dim strFilter As String = "ID2 like '%" & S05F_BK_PhieuChiTien.EscapeLikeValue(txtID2.aaText) & "%'"
             dtFind.DefaultView.RowFilter = strFilter & " or ID1 is null"
             If dtFind.Rows.Count > 0 Then
                 Dim dtShown As DataTable = New DataView(dtFind, "ID1 is not null and (" & strFilter & ")", "", DataViewRowState.CurrentRows).ToTable()
