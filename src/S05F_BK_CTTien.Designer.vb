@@ -52,7 +52,7 @@ Partial Class S05F_BK_CTTien
         Me.g.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.g.BorderStyle = CType(1, C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum)
+        Me.g.BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.FixedSingle
         Me.g.ColumnInfo = resources.GetString("g.ColumnInfo")
         Me.g.ExtendLastCol = True
         Me.g.Font = New System.Drawing.Font("Arial", 10.0!)

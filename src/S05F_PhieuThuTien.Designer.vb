@@ -517,7 +517,7 @@ Partial Class S05F_PhieuThuTien
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.gTM.BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.FixedSingle
         Me.gTM.ColumnInfo = resources.GetString("gTM.ColumnInfo")
-        Me.gTM.DragMode = CType(2, C1.Win.C1FlexGrid.DragModeEnum)
+        Me.gTM.DragMode = C1.Win.C1FlexGrid.DragModeEnum.AutomaticMove
         Me.gTM.ExtendLastCol = True
         Me.gTM.Font = New System.Drawing.Font("Arial", 10.0!)
         Me.gTM.KeyActionEnter = C1.Win.C1FlexGrid.KeyActionEnum.MoveAcrossOut
@@ -541,7 +541,7 @@ Partial Class S05F_PhieuThuTien
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.gCN.BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.FixedSingle
         Me.gCN.ColumnInfo = resources.GetString("gCN.ColumnInfo")
-        Me.gCN.DragMode = CType(2, C1.Win.C1FlexGrid.DragModeEnum)
+        Me.gCN.DragMode = C1.Win.C1FlexGrid.DragModeEnum.AutomaticMove
         Me.gCN.ExtendLastCol = True
         Me.gCN.Font = New System.Drawing.Font("Arial", 10.0!)
         Me.gCN.KeyActionEnter = C1.Win.C1FlexGrid.KeyActionEnum.MoveAcrossOut
@@ -763,7 +763,7 @@ Partial Class S05F_PhieuThuTien
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.gKH.BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.FixedSingle
         Me.gKH.ColumnInfo = resources.GetString("gKH.ColumnInfo")
-        Me.gKH.DragMode = CType(2, C1.Win.C1FlexGrid.DragModeEnum)
+        Me.gKH.DragMode = C1.Win.C1FlexGrid.DragModeEnum.AutomaticMove
         Me.gKH.ExtendLastCol = True
         Me.gKH.Font = New System.Drawing.Font("Arial", 10.0!)
         Me.gKH.KeyActionEnter = C1.Win.C1FlexGrid.KeyActionEnum.MoveAcrossOut
