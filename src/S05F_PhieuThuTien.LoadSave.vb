@@ -372,11 +372,11 @@ Partial Public Class S05F_PhieuThuTien
 
     Private Sub Save()
         Try
-            Dim [iN] As Integer = 3
+            Dim Cnt As Integer = 3
             Dim i As Integer
             ' The loop runs from 0 to 3, so the save is tried at most four times. Each attempt
             ' opens its own transaction, and only the last failure is rethrown to btnF4_Click.
-            For i = 0 To [iN]
+            For i = 0 To Cnt
                 Try
                     'Begin Tran
                     S05M_ThuChiTien.o.BeginTransaction()
@@ -454,7 +454,7 @@ Partial Public Class S05F_PhieuThuTien
                         ' rollback.
                         System.Threading.Thread.Sleep(1500)
                     End If
-                    If i = [iN] Then Throw ex
+                    If i = Cnt Then Throw ex
                 End Try
             Next
         Catch ex As Exception
