@@ -98,20 +98,20 @@ Public Class S05F_DKL_PhieuChiTien
             Dim s00 As New S00C_DanhMuc(o, lg)
 
             '-------Nhan vien-----------
-            Dim tbKH As DataTable = s00.GetCodeName_NhanVien
-            Dim newrow As DataRow = tbKH.NewRow
-            newrow.Item("Code") = "" : newrow.Item("Name") = ""
+            Dim tbNV As DataTable = s00.GetCodeName_NhanVien
+            Dim newrowNV As DataRow = tbNV.NewRow
+            newrowNV.Item("Code") = "" : newrowNV.Item("Name") = ""
             ' The blank row at index 0 makes the default selection send an empty code.
-            tbKH.Rows.InsertAt(newrow, 0)
-            cboMaNV.aaDataSource = tbKH
+            tbNV.Rows.InsertAt(newrowNV, 0)
+            cboMaNV.aaDataSource = tbNV
             cboMaNV.aaSelectIndex = 0
 
             '-------Khach-----------
-            Dim tbNV As DataTable = s00.GetCodeName_DoiTuong
-            Dim newrowNV As DataRow = tbNV.NewRow
-            newrowNV.Item("Code") = "" : newrowNV.Item("Name") = ""
-            tbNV.Rows.InsertAt(newrowNV, 0)
-            cboMaKH.aaDataSource = tbNV
+            Dim tbKH As DataTable = s00.GetCodeName_DoiTuong
+            Dim newrowKH As DataRow = tbKH.NewRow
+            newrowKH.Item("Code") = "" : newrowKH.Item("Name") = ""
+            tbKH.Rows.InsertAt(newrowKH, 0)
+            cboMaKH.aaDataSource = tbKH
             cboMaKH.aaSelectIndex = 0
 
             '-Loai chi phi----------
