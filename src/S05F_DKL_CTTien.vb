@@ -103,8 +103,8 @@ Public Class S05F_DKL_CTTien
             dtpTuNgay.aaValue = New Date(Now.Year, Now.Month, 1)
             dtpDenNgay.aaValue = Now
 
-            Dim nvClass As New S00C_DanhMuc(Me.o, Me.lg)
-            Dim dtblNV As DataTable = nvClass.GetCodeName_NhanVien()
+            Dim oDM As New S00C_DanhMuc(Me.o, Me.lg)
+            Dim dtblNV As DataTable = oDM.GetCodeName_NhanVien()
             ' A blank first row, selected below, leaves the staff filter empty by default; its
             ' code reports as "".
             Dim rwnhb As DataRow = dtblNV.NewRow
@@ -116,7 +116,7 @@ Public Class S05F_DKL_CTTien
             cboMaNV.aaDataSource = dtblNV
             cboMaNV.aaSelectIndex = 0
 
-            Dim dtblDT As DataTable = nvClass.GetCodeName_DoiTuong()
+            Dim dtblDT As DataTable = oDM.GetCodeName_DoiTuong()
             Dim rwnddt As DataRow = dtblDT.NewRow
             With rwnddt
                 .Item("Code") = ""
@@ -127,10 +127,10 @@ Public Class S05F_DKL_CTTien
             cboMaKH.aaSelectIndex = 0
 
             ' Voucher type and payment method get no blank row.
-            Dim dtLP As DataTable = nvClass.GetCodeName_LoaiPhieuTC()
+            Dim dtLP As DataTable = oDM.GetCodeName_LoaiPhieuTC()
             cboLoaiPhieu.aaDataSource = dtLP
 
-            Dim dthttt As DataTable = nvClass.GetCodeName_HinhThucTT()
+            Dim dthttt As DataTable = oDM.GetCodeName_HinhThucTT()
             cboHinhThuc.aaDataSource = dthttt
 
         Catch ex As Exception
