@@ -64,13 +64,13 @@ Public Class S05F_DKL_CTTien
     ''' Fires on every close path, including Esc and a failed load, so the caller always receives
     ''' the current criteria; bFind 0 means confirmed, nonzero means cancelled.
     ''' </summary>
-    Private Sub S05F_DKL_PhieuChiTien_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub S05F_DKL_CTTien_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = Cursors.WaitCursor
         RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, cboLoaiPhieu.aaValueCode, txtID2.aaText, cboHinhThuc.aaValueCode, cboMaNV.aaValueCode, cboMaKH.aaValueCode, find)
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub S05F_DKL_PhieuChiTien_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub S05F_DKL_CTTien_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Call LoadData()
             sec.aaSet_Control(Me, lg)

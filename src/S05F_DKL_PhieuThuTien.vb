@@ -22,7 +22,7 @@ Public Class S05F_DKL_PhieuThuTien
         Me.Close()
     End Sub
 
-    Private Sub S05F_DKL_PhieuChiTien_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub S05F_DKL_PhieuThuTien_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = Cursors.WaitCursor
         ' Raised on every close, by any path; find stays as the constructor set it unless a button
         ' changes it, so a close without a button passes that value.
@@ -62,7 +62,7 @@ Public Class S05F_DKL_PhieuThuTien
         strHinhThuc = HinhThuc
     End Sub
 #End Region
-    Private Sub S05F_DKL_PhieuChiTien_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub S05F_DKL_PhieuThuTien_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             LoadData()
             sec.aaSet_Control(Me, lg)
