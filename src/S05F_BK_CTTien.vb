@@ -236,7 +236,7 @@ Public Class S05F_BK_CTTien
         End Try
     End Sub
 
-    Private Sub txtMaPhieu_aaTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtID2.Validated
+    Private Sub txtID2_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
             ' The typed text is escaped as in the payment list to keep the filter expression valid:

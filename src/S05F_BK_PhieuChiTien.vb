@@ -285,7 +285,7 @@ Public Class S05F_BK_PhieuChiTien
         End Try
     End Sub
 
-    Private Sub txtMaPhieu_aaTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
+    Private Sub txtID2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
             ' The filter is applied on Validated, when focus leaves the box, not on each

@@ -312,7 +312,7 @@ Public Class S05F_BK_PhieuThuTien
     ''' This runs on Validated, not on every keystroke, so the filter changes only when focus leaves
     ''' the box.
     ''' </summary>
-    Private Sub txtMaPhieu_aaTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
+    Private Sub txtID2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtID2.Validated
         Try
             g.Redraw = False
             ' The typed text is escaped as in the payment list, so it cannot break the RowFilter

@@ -169,7 +169,7 @@ Partial Public Class S05F_PhieuChiTien
     End Sub
 #End Region
 
-    Private Sub cboMaKH_aaItemChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMaKH.aaItemSelected
+    Private Sub cboMaKH_aaItemSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMaKH.aaItemSelected
         Try
             Dim ctlKH As New S00_DanhMuc.S00C_DanhMuc(S05M_ThuChiTien.o, S05M_ThuChiTien.lg)
             Dim dt As DataTable = ctlKH.GetDataInfo_KhachHang(cboMaKH.aaValueCode)

@@ -379,7 +379,7 @@ Partial Public Class S05F_PhieuChiTien
 
 #Region "Event"
 
-    Private Sub cboLoaiPhieu_aaItemChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboLoaiPhieu.aaItemSelected
+    Private Sub cboLoaiPhieu_aaItemSelected(ByVal sender As Object, ByVal e As EventArgs) Handles cboLoaiPhieu.aaItemSelected
         Try
             Me.Changed_LoaiPhieu()
         Catch ex As Exception

@@ -168,7 +168,7 @@ Partial Public Class S05F_PhieuThuTien
         End If
     End Sub
 
-    Private Sub cboMaKH_aaItemChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMaKH.aaItemSelected
+    Private Sub cboMaKH_aaItemSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMaKH.aaItemSelected
         Try
             Dim objCustomer As New S00_DanhMuc.S00C_DanhMuc(o, lg)
             Dim dt As DataTable

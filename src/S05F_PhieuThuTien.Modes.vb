@@ -357,7 +357,7 @@ Partial Public Class S05F_PhieuThuTien
         txtID2.Enabled = False
         Mode = Status_Form.Save
     End Sub
-    Private Sub cboLoaiPhieu_aaItemChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLoaiPhieu.aaItemSelected
+    Private Sub cboLoaiPhieu_aaItemSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLoaiPhieu.aaItemSelected
         Try
             Changed_LoaiPhieu()
         Catch ex As Exception
