@@ -26,7 +26,7 @@ Public Class S05F_DKL_PhieuThuTien
         Me.Cursor = Cursors.WaitCursor
         ' Raised on every close, by any path; find stays as the constructor set it unless a button
         ' changes it, so a close without a button passes that value.
-        RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, CStr(cboLoaiPhieu.aaValueCode), txtID2.aaText, CStr(cboHinhThuc.aaValueCode), CStr(cboMaNV.aaValueCode), CStr(cboMaKH.aaValueCode), find)
+        RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, cboLoaiPhieu.aaValueCode, txtID2.aaText, cboHinhThuc.aaValueCode, cboMaNV.aaValueCode, cboMaKH.aaValueCode, find)
         Me.Cursor = Cursors.Default
     End Sub
 

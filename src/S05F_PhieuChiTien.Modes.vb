@@ -166,13 +166,11 @@ Partial Public Class S05F_PhieuChiTien
     ''' Fetches the customer's invoices for the voucher, with names in the current language.
     ''' </summary>
     Public Function LayDSHoaDon(ByVal MaKH As String) As DataTable
-        Dim dt As DataTable
         Try
             o.Add_NewCommand("S05S_GetData_HoaDonChoPhieuChi", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             o.Add_MyParametersCommand("@MaKH", SqlDbType.NVarChar, MaKH)
             o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
-            dt = o.ExecCommand_ReturnTable(o.Get_NewCommand)
-            Return dt
+            Return o.ExecCommand_ReturnTable(o.Get_NewCommand)
         Catch ex As Exception
             Throw ex
         End Try

@@ -157,8 +157,7 @@ Partial Public Class S05F_PhieuThuTien
             o.Add_NewCommand("S05S_GetData_HoaDonChoPhieuThu", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             o.Add_MyParametersCommand("@MaKH", SqlDbType.NVarChar, MaKH)
             o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
-            Dim dt As DataTable = o.ExecCommand_ReturnTable(o.Get_NewCommand)
-            Return dt
+            Return o.ExecCommand_ReturnTable(o.Get_NewCommand)
         Catch ex As Exception
             Throw ex
         End Try

@@ -51,13 +51,11 @@ Module S05M_ThuChiTien
     End Function
     '---------Lấy Thông Tin Công Ty---------
     Public Function GetCompanyInfo() As DataTable
-        Dim tbl As DataTable
         Try
             If o Is Nothing Then
                 o = New sys_ConData.sys_ConData
             End If
-            tbl = o.ExecQuery_ReturnTable("exec dbo.Company_Info")
-            Return tbl
+            Return o.ExecQuery_ReturnTable("exec dbo.Company_Info")
         Catch ex As Exception
             Throw ex
         End Try
